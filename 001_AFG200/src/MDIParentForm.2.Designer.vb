@@ -1,0 +1,54 @@
+Partial Class MDIParentForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents WaveformMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SineToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SquareToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PulseleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RampToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NoiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContentsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Pic1 As System.Windows.Forms.PictureBox
+    Friend WithEvents NewToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SineToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SquareToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RampToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FileToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents NoiseToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PulseToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SetupToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Pic2 As System.Windows.Forms.PictureBox
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents Channel1 As System.Windows.Forms.TabPage
+    Friend WithEvents Channel2 As System.Windows.Forms.TabPage
+    Friend WithEvents Ch1cobFreq As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Ch1FreqNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Ch1cobAmpl As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Ch1AmplNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Ch1PhaseNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Ch1DCNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Ch2PhaseNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Ch2DCNum As System.Windows.Forms.NumericUpDown
+End Class

@@ -1,0 +1,61 @@
+Partial Class MDIParentForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Ch2cobAmpl As System.Windows.Forms.ComboBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Ch2AmplNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Ch2cobFreq As System.Windows.Forms.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Ch2FreqNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents Modulation As System.Windows.Forms.TabPage
+    Friend WithEvents Sweep As System.Windows.Forms.TabPage
+    Friend WithEvents Burst As System.Windows.Forms.TabPage
+    Friend WithEvents ActionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConnectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents CH1cobWaveform As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CH2cobWaveform As System.Windows.Forms.ComboBox
+    Friend WithEvents Ch1cobLoad As System.Windows.Forms.ComboBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Ch2cobLoad As System.Windows.Forms.ComboBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents MODOFF As System.Windows.Forms.TabPage
+
+    Friend WithEvents ch1LabDutySymm As System.Windows.Forms.Label
+    Friend WithEvents ch1DutySymmNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ch2LabDutySymm As System.Windows.Forms.Label
+    Friend WithEvents ch2DutySymmNum As System.Windows.Forms.NumericUpDown
+    Friend WithEvents CH1cobWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents CH2cobWidth As System.Windows.Forms.ComboBox
+    Friend WithEvents ARBToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SendCommandsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Arb1cobFreq As System.Windows.Forms.ComboBox
+    Friend WithEvents Arb1numFreq As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Arb1cobRate As System.Windows.Forms.ComboBox
+    Friend WithEvents Arb1numRate As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Arb1buttWaveEdit As System.Windows.Forms.Button
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Arb2cobFreq As System.Windows.Forms.ComboBox
+    Friend WithEvents Arb2numFreq As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents Arb2cobRate As System.Windows.Forms.ComboBox
+    Friend WithEvents Arb2numRate As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents Arb2buttWaveForm As System.Windows.Forms.Button
+    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
+    Friend WithEvents NumericUpDown5 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents ComboBox4 As System.Windows.Forms.ComboBox
+    Friend WithEvents NumericUpDown6 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NumericUpDown7 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents NumericUpDown8 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+End Class

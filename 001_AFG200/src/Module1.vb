@@ -1,0 +1,153 @@
+Module Module2
+
+    ''' <summary>
+    ''' Returns milliseconds since Windows started. The count wraps to 0 after 2^32 ms, and Delay
+    ''' corrects for that wrap.
+    ''' </summary>
+    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Const BlankPointValue As Double = -9999
+
+    Public CopyPts() As Double
+    Public SelectAFG As String
+    Public DisplaySamplingRate As Double         '400 to 955, we don't use this yet
+    Public DefaultPoints As Double
+    Public DefaultVpp As Double                  ' This defines a vpp value which determines the full scale size in DACBits
+    Public MouseLeftDownFlag As Boolean
+    Public DefaultFormSize As Size
+    Public ActiveForm1 As Form1
+    Public afgselectvalue As dlgSelectAFG
+    '
+    ' The Wavemaker* series of variables is a collection of data that
+    ' primarily has to do with the controlling the appearance and
+    ' operations of the WaveMaker window and everything it controls
+    '
+    Public XSubGridlineSpacing As Double
+    Public YSubGridlineSpacing As Double
+    Public XGridlineSpacing As Double
+    Public YGridlineSpacing As Double
+    Public XGridlineAuto As Boolean
+    Public YGridlineAuto As Boolean
+    Public XGridlineVisible As Boolean
+    Public YGridlineVisible As Boolean
+    Public XSubGridlineVisible As Boolean
+    Public YSubGridlineVisible As Boolean
+    Public GridBackgroundColor As Color
+    Public GridPrimaryColor As Color
+    Public GridSecondaryColor As Color
+    Public HiLevel As Double
+    Public LoLevel As Double
+    Public ZeroLevel As Double
+    Public MyComPortList() As String
+    Public MyCOMPortCount As Integer
+    Public InterruptSend As Boolean        'This flag allows one process to "interrupt" another thread that is busy
+    Public SendOutWaveStartPoint As Long
+    Public SendOutWaveStopPoint As Long
+    Public SendToMemoryAddress As Long
+    Public SelectedInterface As String
+    Public isSendOut As Boolean 'If it have begun send to AFG200
+    Public ReadSendOK As Boolean 'True if send data ok,or false
+    Public SelectChannel As String '1 for Channel1 ,or 2 for Channel2
+    Public SampRateMax As Single 'Max of Sample Rate
+
+    ''' <summary>
+    ''' Blocks the caller but pumps messages on every pass, so UI event handlers, including ones
+    ''' that call back into this code, can run during the wait. Accuracy is about one Sleep period.
+    ''' </summary>
+    Public Sub Delay(ByVal Delay_mS As Long)
+        Dim LastTime As Long
+        Dim CurrentTime As Long
+        Dim Elapsed As Long
+        '
+        '
+        ' If the caller has asked for 0 delay, copy shot.
+        '
+        If Delay_mS <= 0 Then Exit Sub
+        '
+        ' We can either sit in a loop and keep executing operating system
+        ' Application.DoEvents() calls (which tend to starve other threads)
+        ' so we've chosen the approach of a simple System Sleep(1) call
+        ' until the desired delay is attained. This seems to result in
+        ' a more responsive approach.
+        '
+        Try
+            ' Elapsed starts at 0, so the loop always runs at least once for a positive delay.
+            LastTime = timeGetTime()
+            While (Elapsed < Delay_mS)
+                System.Threading.Thread.Sleep(1)    ' Take a nap for 1mS
+                System.Windows.Forms.Application.DoEvents()
+                CurrentTime = timeGetTime()
+                Elapsed = CurrentTime - LastTime
+                If (Elapsed < 0) Then
+                    ' Adds 2^32 when the counter has wrapped. For example, Last = 4294967290 and
+                    ' Current = 4 give -4294967286, which becomes 10 ms.
+                    Elapsed = Elapsed + 4294967296
+                End If
+            End While
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Values of X outside X1 to X2 are extrapolated along the same line. For example, (0,0) and
+    ''' (10,5) with X = 4 give 2. X1 = X2 divides a Double by zero and gives Infinity or NaN, not an
+    ''' exception.
+    ''' </summary>
+    Public Function InterpolateY(ByRef X1 As Double, ByRef Y1 As Double, ByRef X2 As Double, ByRef Y2 As Double, ByRef X As Double) As Double
+        ' Find y such that [x1,y1], [x,y] and [x2, y2]
+        ' lie on a common line
+        InterpolateY = ((Y2 - Y1) / (X2 - X1)) * (X - X1) + Y1
+    End Function
+
+    ''' <summary>
+    ''' Also sets the shared MyCOMPortCount. When no ports are found it returns False and leaves
+    ''' PortNameList as it was.
+    ''' </summary>
+    Public Function ListComPorts(ByRef PortNameList() As String) As Boolean
+        Dim Index As Integer
+        '
+        ' Generate a list of all the available Comm ports on this machine
+        ' Return "true" if one or more ports are found and initialized
+        '
+        MyCOMPortCount = My.Computer.Ports.SerialPortNames.Count
+        If (MyCOMPortCount <= 0) Then
+            Return (False)
+        Else
+            ' ReDim without Preserve drops the old entries and sizes the array to exactly the port
+            ' count.
+            ReDim PortNameList(MyCOMPortCount - 1)
+            For Index = 0 To MyCOMPortCount - 1
+                PortNameList(Index) = My.Computer.Ports.SerialPortNames.Item(Index)
+            Next Index
+            Return (True)
+        End If
+    End Function
+
+    
+End Module
+
+''' <summary>
+''' One undo snapshot: the wave points plus the edit area and positions.
+''' </summary>
+Public Class UndoRecord
+    '
+    ' Hold 1 record of an undo operation
+    '
+    Public WavePoints() As Double
+    Public EditWidth As Double
+    Public EditHeight As Double
+    Public EditTop As Double
+    Public EditLeft As Double
+    Public EndPosition As Integer
+    Public InsertPosition As Integer
+    ''' <summary>
+    ''' WavePoints gets DefaultPoints + 1 elements, so DefaultPoints must be set before any record
+    ''' is created; with 0 it holds one element.
+    ''' </summary>
+    Public Sub New()
+        '
+        ' Initialize all the data
+        '
+        ReDim WavePoints(DefaultPoints)
+    End Sub
+End Class

@@ -1,0 +1,50 @@
+Partial Class mdiMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DownToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HandToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HandToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LineToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SineToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SquareToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TriangleToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RampToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SincToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExpRiseToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExpFallToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents NoiseToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DCToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SendToAFGToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImportAFGToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SetupToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImportAFGToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SendOutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LeftToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RightToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DownToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PeriodOrNumberToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ApplicatiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AppOptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents NewToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PrintToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents EditToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents CutToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents CopyToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PastToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents UndoToolStripButton As System.Windows.Forms.ToolStripButton
+End Class
