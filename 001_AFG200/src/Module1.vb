@@ -123,7 +123,36 @@ Module Module2
         End If
     End Function
 
-    
+    ''' <summary>
+    ''' Draws a grid of Divisions by Divisions cells over the edit area and the step trace of
+    ''' Points onto MP, in the grid colors of the editor, then shows MP on g. The edit area fills
+    ''' the whole Width by Height picture, EditTop at the top edge.
+    ''' </summary>
+    Public Sub DrawGridWave(ByRef MP As MyCanvas1, ByRef g As Graphics, ByVal Width As Integer, ByVal Height As Integer, ByVal EditLeft As Double, ByVal EditTop As Double, ByVal EditWidth As Double, ByVal EditHeight As Double, ByRef Points() As Double, ByVal BackColor As Color, ByVal Divisions As Integer)
+        Dim i As Integer
+        Dim Pen1 As New Pen(GridPrimaryColor)
+        If Points Is Nothing Or EditWidth = 0 Or EditHeight = 0 Then Exit Sub
+        MP.CustomLeft = EditLeft
+        MP.CustomTop = EditTop
+        MP.CustomWidth = EditWidth * MP.Width / Width
+        MP.CustomHeight = -EditHeight * MP.Height / Height
+        MP.MyGraphic.Clear(BackColor)
+        MP.MyGraphic.FillRectangle(New SolidBrush(GridBackgroundColor), 0, 0, Width, Height)
+        For i = 0 To Divisions
+            MP.MyGraphic.DrawLine(Pen1, MP.CXtoPix(EditLeft + i * EditWidth / Divisions), 0, MP.CXtoPix(EditLeft + i * EditWidth / Divisions), Height)
+            MP.MyGraphic.DrawLine(Pen1, 0, MP.CYtoPix(EditTop - i * EditHeight / Divisions), Width, MP.CYtoPix(EditTop - i * EditHeight / Divisions))
+        Next
+        ' Two points per sample, at its start and end, draw each sample as a flat step.
+        Dim Steps(2 * Points.Length - 1) As Point
+        For i = 0 To UBound(Points)
+            Steps(2 * i) = New Point(MP.CXtoPix(EditLeft + i), MP.CYtoPix(Points(i)))
+            Steps(2 * i + 1) = New Point(MP.CXtoPix(EditLeft + i + 1), Steps(2 * i).Y)
+        Next
+        Pen1.Color = Color.Red
+        MP.MyGraphic.DrawLines(Pen1, Steps)
+        g.DrawImage(MP.Mybmp, 0, 0)
+    End Sub
+
 End Module
 
 ''' <summary>

@@ -284,6 +284,8 @@ Partial Public Class mdiMain
         MDIParentForm.TabControl2.Enabled = False
         MDIParentForm.FileToolStrip.Enabled = False
         Me.Text = "Arbitrary Waveform Editing Software (Ver:" & My.Application.Info.Version.ToString & ")"
+        ' Form1 and dlgWaveformSetting scale to Form1's designed size, so it is set before the first Form1.
+        DefaultFormSize = New Size(784, 564)
         ' The saved folder, grid and colour settings below are applied only after this call.
         ShowNewForm(Nothing, Nothing)
         FileFolder = My.Settings.ArbFileFolder
