@@ -3,4 +3,7 @@
 cd "$(dirname "$0")"
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
 export DISPLAY="${DISPLAY:-:0}"
-exec mono 001_AFG200/src/bin/Debug/net48/AFG200.exe "$@"
+stubs/instrument/run.sh "${AFG_PORT:-/dev/ttyUSB0}" &
+trap 'kill $! 2>/dev/null' EXIT
+sleep 2
+mono 001_AFG200/src/bin/Debug/net48/AFG200.exe "$@"

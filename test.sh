@@ -13,14 +13,18 @@ fi
 mkdir -p stubs/bin
 gcc -shared -fPIC -O2 -o stubs/bin/libwinapi.so stubs/winapi/winapi.c
 gcc -shared -fPIC -O2 -o stubs/bin/libptymodem.so stubs/ptymodem/ptymodem.c -ldl
-dotnet build AFG200.slnx -nologo -v q
+dotnet build AFG200.slnx -nologo -v q -clp:ErrorsOnly
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:97
     Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 &
-    trap 'kill $! 2>/dev/null' EXIT
     sleep 2
 fi
+export AFG_PORT="${AFG_PORT:-/dev/ttyUSB0}" AFG_SILENT_PORT="${AFG_SILENT_PORT:-/dev/ttyUSB9}"
+stubs/instrument/run.sh "$AFG_PORT" &
+stubs/instrument/run.sh "$AFG_SILENT_PORT" silent &
+trap 'kill $(jobs -p) 2>/dev/null' EXIT
+sleep 2
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 rc=0
 mono "$runner" tests/AFG200.Tests/bin/Debug/net48/AFG200.Tests.dll -noappdomain -parallel none -xml tests/results.xml "$@" || rc=$?

@@ -259,6 +259,13 @@ Public Class COM
         inString = OutString
         Return Flag
     End Function
+    ''' <summary>
+    ''' What is buffered, or "" when nothing is (under Mono the base call would wait for data).
+    ''' </summary>
+    Public Shadows Function ReadExisting() As String
+        If BytesToRead = 0 Then Return ""
+        Return MyBase.ReadExisting()
+    End Function
     Public Function GetIDN() As String
         Dim Temp As String = ""
         If Not Me.IsOpen Then

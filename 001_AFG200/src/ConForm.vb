@@ -51,6 +51,8 @@ Public Class ConForm
 
     Private Sub ButtOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtOK.Click
         Try
+            ' PortName cannot change on an open port, so a second Connect closes the first.
+            AFG.Disconnect()
             AFG.Portname = Me.cobCOM.Text
             ' Disabled so a second click cannot start another connect while this one runs.
             Me.ButtOK.Enabled = False

@@ -55,6 +55,21 @@ Friend Module Ui
         Loop
     End Sub
 
+    ''' <summary>The instrument stand-in's port, and one where nothing answers (test.sh starts both).</summary>
+    Public ReadOnly Port As String = If(Environment.GetEnvironmentVariable("AFG_PORT"), "/dev/ttyUSB0")
+    Public ReadOnly SilentPort As String = If(Environment.GetEnvironmentVariable("AFG_SILENT_PORT"), "/dev/ttyUSB9")
+
+    ''' <summary>Shows the main window and connects as its user does: Connect, pick the port, OK.</summary>
+    Public Function Connect(Optional ByVal portName As String = Nothing) As Boolean
+        App.MDIParentForm.Show()
+        Pump()
+        App.ConForm.Show()
+        App.ConForm.cobCOM.Text = If(portName, Port)
+        App.ConForm.ButtOK.PerformClick()
+        Pump()
+        Return IsConnect
+    End Function
+
     ''' <summary>Opens the waveform editor as the ARB "Waveform Edit" button does, with its first window.</summary>
     Public Function OpenEditor() As Form1
         App.mdiMain.Show()
