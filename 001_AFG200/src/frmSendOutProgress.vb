@@ -122,6 +122,13 @@ Public Class frmSendOutProgress
             panelSend.Visible = True
             panelImport.Visible = False
             Me.Text = sSend & sInterFace & ")"
+            ' The range worked out from the selection in mdiMain goes into the boxes btnSend_Click
+            ' reads. The start is zeroed first, so the new length is not trimmed against the last
+            ' send's start; an empty window (one point) sends the box's minimum of two.
+            nupSendStartpoint.Value = 0
+            nupSendLength.Value = Math.Max(SendOutWaveStopPoint - SendOutWaveStartPoint + 1, nupSendLength.Minimum)
+            nupSendStartpoint.Value = SendOutWaveStartPoint
+            nipSendMemory.Value = SendToMemoryAddress
         Else
             panelSend.Visible = False
             panelImport.Visible = True
