@@ -87,9 +87,22 @@ Public Class EditorInstrumentTests
     <Fact>
     Public Sub SendAndImportRangesStayWithinTheMemory()
         Ui.Run(Sub()
-                   EditorWithWave(100)
+                   Dim f As Form1 = EditorWithWave(4096)
                    Dim d As frmSendOutProgress = Ui.App.frmSendOutProgress
-                   isSendOut = True
+                   Dim shown As New List(Of String)
+                   Dim look As Action = Sub()
+                                            shown.Add(d.nupSendStartpoint.Value & "," & d.nupSendLength.Value & "," & d.nipSendMemory.Value)
+                                            d.btnCancel.PerformClick()
+                                        End Sub
+                   ' A selection at the end of the memory, then none (the whole wave).
+                   f.SelectStartX = 4000 : f.SelectEndX = 4095
+                   WhenShown(d, look)
+                   Ui.App.mdiMain.SendOutToolStripMenuItem.PerformClick()
+                   f.SelectEndX = f.SelectStartX
+                   WhenShown(d, look)
+                   Ui.App.mdiMain.SendOutToolStripMenuItem.PerformClick()
+                   Assert.Equal({"4000,96,4000", "0,4096,0"}, shown)
+                   ' A start, length or address typed past the 4096 points of memory is pulled back.
                    d.Show()
                    d.nupSendLength.Value = 20
                    d.nupSendStartpoint.Value = 5000
