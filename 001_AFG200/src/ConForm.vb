@@ -91,7 +91,47 @@ Public Class ConForm
                 Me.Cursor = Cursors.WaitCursor
                 Me.Label1.Text = "It's Loading..."
                 Me.Label1.Visible = True
-                AFG.SendCMD("*RST")
+                ' The instrument's settings are read back rather than reset, each Read step
+                ' showing its progress in Label1, so the window shows what the instrument holds.
+                MDIParentForm.ReadSource1()
+                If MDIParentForm.ReadMod1() Then
+                    Select Case Mod1.State
+                        Case "AM"
+                            MDIParentForm.ReadAM1()
+                        Case "FM"
+                            MDIParentForm.ReadFM1()
+                        Case "FSK"
+                            MDIParentForm.ReadFSK1()
+                        Case "PM"
+                            MDIParentForm.ReadPM1()
+                        Case "SUM"
+                            MDIParentForm.ReadSUM1()
+                    End Select
+                End If
+                MDIParentForm.ReadSweep1()
+                MDIParentForm.ReadBurst1()
+                If DrawPic2 Then
+                    MDIParentForm.ReadSource2()
+                    If MDIParentForm.ReadMod2() Then
+                        Select Case Mod2.State
+                            Case "AM"
+                                MDIParentForm.ReadAM2()
+                            Case "FM"
+                                MDIParentForm.ReadFM2()
+                            Case "FSK"
+                                MDIParentForm.ReadFSK2()
+                            Case "PM"
+                                MDIParentForm.ReadPM2()
+                            Case "SUM"
+                                MDIParentForm.ReadSUM2()
+                        End Select
+                    End If
+                    MDIParentForm.ReadSweep2()
+                    MDIParentForm.ReadBurst2()
+                End If
+                ' The shared MOD, Sweep and Burst panels and their ON/OFF buttons then show the
+                ' selected channel, as a change of channel tab does.
+                MDIParentForm.TabControl1_SelectedIndexChanged(Me, EventArgs.Empty)
                 MDIParentForm.TabControl1.Enabled = True
                 MDIParentForm.TabControl2.Enabled = True
                 MDIParentForm.SendCommandsToolStripMenuItem.Enabled = True

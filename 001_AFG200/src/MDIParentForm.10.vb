@@ -351,9 +351,10 @@ Partial Public Class MDIParentForm
 #Region "CHEANGE"
     ''' <summary>
     ''' Switches the form between channels. It sets the command prefix, restores that channel's mode
-    ''' tab and ON/OFF indicators, reloads its settings, and enables only its picture box.
+    ''' tab and ON/OFF indicators, reloads its settings, and enables only its picture box. Connect
+    ''' calls it too, after reading the instrument's settings back.
     ''' </summary>
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+    Friend Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Try
             If IsSendOK = True Then
                 IsSendOK = False

@@ -32,14 +32,17 @@ Partial Public Class MDIParentForm
 
                 'پارامتر Ncycles
                 AFG.SendQuery("sour1:burst:NCYC?", cncycle)
-                ' On a non-numeric reply, Burst1.Cycles keeps its old value. Index 2 of the source
-                ' list may be replaced below by an IMM or MAN reply.
+                ' On a non-numeric reply (INF), Burst1.Cycles keeps its old value. Index 2 of the
+                ' source list may be replaced below by an IMM or MAN reply; Infinite keeps it for
+                ' LoadBurst1.
                 If IsNumeric(cncycle) Then
                     BurstnumCycle.Value = Val(cncycle)
                     Burst1.Cycles = Val(cncycle)
+                    Burst1.Infinite = ""
                 Else
                     BurstnumCycle.Enabled = False
                     BurstcobSource.SelectedIndex = 2
+                    Burst1.Infinite = "INF"
                 End If
                 AFG.Delay(200)
 
@@ -171,9 +174,11 @@ Partial Public Class MDIParentForm
                 If IsNumeric(cncycle) Then
                     BurstnumCycle.Value = Val(cncycle)
                     Burst2.Cycles = Val(cncycle)
+                    Burst2.Infinite = ""
                 Else
                     BurstnumCycle.Enabled = False
                     BurstcobSource.SelectedIndex = 2
+                    Burst2.Infinite = "INF"
                 End If
                 AFG.Delay(200)
 

@@ -125,7 +125,9 @@ Partial Public Class MDIParentForm
 
     ''' <summary>
     ''' Probes channel 2 in the order AM, FM, FSK, PM, SUM and stops at the first state that reads
-    ''' 1. Later states are never queried. Returns True only when a modulation is on.
+    ''' 1. Later states are never queried. Returns True only when a modulation is on, and then
+    ''' leaves IsSendOK False, so that the caller's Read of that type fills the panel without
+    ''' sending.
     ''' </summary>
     Public Function ReadMod2() As Boolean
         Dim strState As String, strState1 As String, _
@@ -134,8 +136,8 @@ Partial Public Class MDIParentForm
 
         Try
 
-            ' IsSendOK stays False while queries are pending and is set True on every exit,
-            ' including the error path.
+            ' IsSendOK stays False while queries are pending and is set True when no modulation is
+            ' on and on the error path.
             IsSendOK = False
 
             AFG.SendQuery("sour2:am:stat?", strState)
@@ -143,7 +145,6 @@ Partial Public Class MDIParentForm
             If Val(strState) = 1 Then
                 Select2 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ' ModcobType indices 0 to 4 follow the probe order AM, FM, FSK, PM, SUM.
                 ModcobType.SelectedIndex = 0
                 Mod2.State = "AM"
@@ -157,7 +158,6 @@ Partial Public Class MDIParentForm
             If Val(strState1) = 1 Then
                 Select2 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 1
                 Mod2.State = "FM"
                 ModcobDev.Visible = True
@@ -170,7 +170,6 @@ Partial Public Class MDIParentForm
             If Val(strState2) = 1 Then
                 Select2 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 2
                 Mod2.State = "FSK"
                 ModcobDev.Visible = True
@@ -187,7 +186,6 @@ Partial Public Class MDIParentForm
             If Val(strState3) = 1 Then
                 Select2 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 3
                 Mod2.State = "PM"
                 Return (True)
@@ -199,7 +197,6 @@ Partial Public Class MDIParentForm
             If Val(strState4) = 1 Then
                 Select2 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 4
                 Mod2.State = "SUM"
                 Return (True)
@@ -236,7 +233,6 @@ Partial Public Class MDIParentForm
             If Val(strState) = 1 Then
                 Select1 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 0
                 Mod1.State = "AM"
                 Return (True)
@@ -248,7 +244,6 @@ Partial Public Class MDIParentForm
             If Val(strState1) = 1 Then
                 Select1 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 1
                 Mod1.State = "FM"
                 ModcobDev.Visible = True
@@ -261,7 +256,6 @@ Partial Public Class MDIParentForm
             If Val(strState2) = 1 Then
                 Select1 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 2
                 Mod1.State = "FSK"
                 ModcobDev.Visible = True
@@ -276,7 +270,6 @@ Partial Public Class MDIParentForm
             If Val(strState3) = 1 Then
                 Select1 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 3
                 Mod1.State = "PM"
                 Return (True)
@@ -288,7 +281,6 @@ Partial Public Class MDIParentForm
             If Val(strState4) = 1 Then
                 Select1 = 1
                 TabControl2.SelectedIndex = 1
-                IsSendOK = True
                 ModcobType.SelectedIndex = 4
                 Mod1.State = "SUM"
                 Return (True)

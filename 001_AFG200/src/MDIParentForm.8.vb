@@ -94,10 +94,9 @@ Partial Public Class MDIParentForm
                 Case "DBM"
                     Ch1cobAmpl.SelectedIndex = 0
                 Case "VRMS"
-                    ' An amplitude of 3 gives 1.06 and index 2; an amplitude of 2 gives 0.707 and
-                    ' index 1.
+                    ' The combo offers only mVPP (index 0) and VPP (index 1).
                     If ChannelOne.Ampl * 0.3535 > 1 Then
-                        Ch1cobAmpl.SelectedIndex = 2
+                        Ch1cobAmpl.SelectedIndex = 1
                     Else
                         Ch1cobAmpl.SelectedIndex = 1
                     End If
@@ -105,7 +104,7 @@ Partial Public Class MDIParentForm
                     If ChannelOne.Ampl > 1 Then
                         Ch1cobAmpl.SelectedIndex = 1
                     Else
-                        Ch1cobAmpl.SelectedIndex = 3
+                        Ch1cobAmpl.SelectedIndex = 0
                     End If
             End Select
             AFG.Delay(200) 'set the response
@@ -113,11 +112,12 @@ Partial Public Class MDIParentForm
             ConForm.Label1.Text = "Read Source1:DCO"
             AFG.SendQuery("source1:dco?", DcOffset)    '讀取目前直流準位值
             ChannelOne.Offset = Val(DcOffset)
+            Ch1DCNum.Value = ChannelOne.Offset
             AFG.Delay(200) 'set the response
 
             ConForm.Label1.Text = "Read OUTP1"
             AFG.SendQuery("outp1?", OUTP)      '讀取目前輸出狀態標誌
-            ChannelOne.Output = Val(OUTP)
+            ChannelOne.Output = IIf(Val(OUTP) = 1, "ON", "OFF")
             AFG.Delay(200) 'set the response
 
             ConForm.Label1.Text = "Read OUTP1:LOAD"
@@ -129,11 +129,15 @@ Partial Public Class MDIParentForm
                 Case Else
                     Ch1cobLoad.SelectedIndex = 1
             End Select
-            ChannelOne.OUTPutLoad = Ch1cobLoad.Text
+            ChannelOne.OUTPutLoad = IIf(Ch1cobLoad.SelectedIndex = 0, "DEF", "INF")
             AFG.Delay(300) 'set the response
             ' Set only after every query has finished; the Catch also sets it, so a failed read
             ' never leaves it False.
             IsSendOK = True
+            ' The unit combos were set while sending was off, so their handlers now show the
+            ' frequency and amplitude in the chosen units and set the matching factors.
+            Ch1cobFreq_SelectedIndexChanged(Me, EventArgs.Empty)
+            Ch1cobAmpl_SelectedIndexChanged(Me, EventArgs.Empty)
 
         Catch ex As System.Exception
             IsSendOK = True
@@ -222,7 +226,7 @@ Partial Public Class MDIParentForm
                     Ch2cobAmpl.SelectedIndex = 0
                 Case "VRMS"
                     If ChannelTwo.Ampl * 0.3535 > 1 Then
-                        Ch2cobAmpl.SelectedIndex = 2
+                        Ch2cobAmpl.SelectedIndex = 1
                     Else
                         Ch2cobAmpl.SelectedIndex = 1
                     End If
@@ -230,7 +234,7 @@ Partial Public Class MDIParentForm
                     If ChannelTwo.Ampl > 1 Then
                         Ch2cobAmpl.SelectedIndex = 1
                     Else
-                        Ch2cobAmpl.SelectedIndex = 3
+                        Ch2cobAmpl.SelectedIndex = 0
                     End If
             End Select
             AFG.Delay(200) 'set the response
@@ -238,12 +242,13 @@ Partial Public Class MDIParentForm
             ConForm.Label1.Text = "Read Source2:DCO"
             AFG.SendQuery("source2:dco?", DcOffset)    '讀取目前直流準位值
             ChannelTwo.Offset = Val(DcOffset)
+            Ch2DCNum.Value = ChannelTwo.Offset
             AFG.Delay(200) 'set the response
 
             '顯示輸出狀態
             ConForm.Label1.Text = "Read OUTP2"
             AFG.SendQuery("outp2?", OUTP)      '讀取目前輸出狀態標誌
-            ChannelTwo.Output = Val(OUTP)
+            ChannelTwo.Output = IIf(Val(OUTP) = 1, "ON", "OFF")
             AFG.Delay(200) 'set the response
 
             '顯示負載值
@@ -255,9 +260,11 @@ Partial Public Class MDIParentForm
                 Case Else
                     Ch2cobLoad.SelectedIndex = 1
             End Select
-            ChannelTwo.OUTPutLoad = Ch2cobLoad.Text
+            ChannelTwo.OUTPutLoad = IIf(Ch2cobLoad.SelectedIndex = 0, "DEF", "INF")
             AFG.Delay(300)   'set the response
             IsSendOK = True
+            Ch2cobFreq_SelectedIndexChanged(Me, EventArgs.Empty)
+            Ch2cobAmpl_SelectedIndexChanged(Me, EventArgs.Empty)
         Catch ex As System.Exception
             IsSendOK = True
             MsgBox("Error Occured. Error=" & vbTab & Err.Number & " , " & Err.Description)
