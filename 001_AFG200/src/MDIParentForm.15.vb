@@ -219,8 +219,8 @@ Partial Public Class MDIParentForm
                     End If
                 End If
 
+                IsSendOK = True
             End If
-            IsSendOK = True
         Catch Ex As Exception
             ' The guard is reset on failure too. Otherwise one exception would leave every handler
             ' ignoring input.

@@ -310,6 +310,10 @@ Partial Public Class MDIParentForm
                 Else
                     ModcobType.Text = Mod2.State
                 End If
+                ' This is the only normal-path reset of the guard. Every early exit above must
+                ' restore it itself. The re-sync path below leaves it as it found it (False), so a
+                ' fill that sets the type sends nothing.
+                IsSendOK = True
             Else
                 If TabControl1.SelectedIndex = 0 Then
                     ModcobType.Text = Mod1.State
@@ -325,9 +329,6 @@ Partial Public Class MDIParentForm
             Else
                 If TrackCpl Then TrackMod2()
             End If
-            ' This is the only normal-path reset of the guard. Every early exit above must restore
-            ' it itself.
-            IsSendOK = True
         Catch ex As Exception
             ' Without this reset, one failure would leave the guard cleared, and every later
             ' change would only re-sync without sending.
