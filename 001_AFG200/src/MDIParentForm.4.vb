@@ -13,6 +13,10 @@ Partial Public Class MDIParentForm
         ModcobFreq.Items.Add("mHz")
         ModcobFreq.Items.Add("Hz")
         ModcobFreq.Items.Add("kHz")
+        ' Every case below shows its values in Hz (ModcobFreq index 1, ModcobDev index 2) while
+        ' sending is off, when the unit handlers do not run, so their factors are set here.
+        ModFreqUnit = 1
+        DevUnit = 1
         If Select1 = 1 Then
             Ch1FreqNum.Enabled = True
             Ch1cobFreq.Enabled = True
@@ -71,8 +75,9 @@ Partial Public Class MDIParentForm
 
                 ModcobDev.SelectedIndex = 2
                 ModnumDepth.Value = Mod1.ModFSK.HopFreq
-                ' Index 2 selects kHz. The "MHz" entry added above exists only in this case.
-                ModcobFreq.SelectedIndex = 2
+                ' Index 1 selects Hz, the unit FSKRate is kept in. The "MHz" entry added above
+                ' exists only in this case.
+                ModcobFreq.SelectedIndex = 1
                 ModnumFreq.Value = Mod1.ModFSK.FSKRate
             Case "PM"
                 ModlabDepth.Text = "Phase Dev"
@@ -113,6 +118,8 @@ Partial Public Class MDIParentForm
         ModcobFreq.Items.Add("mHz")
         ModcobFreq.Items.Add("Hz")
         ModcobFreq.Items.Add("kHz")
+        ModFreqUnit = 1
+        DevUnit = 1
 
         If Select2 = 1 Then
             Ch2FreqNum.Enabled = True
@@ -165,7 +172,7 @@ Partial Public Class MDIParentForm
                 End If
                 ModcobDev.SelectedIndex = 2
                 ModnumDepth.Value = Mod2.ModFSK.HopFreq
-                ModcobFreq.SelectedIndex = 2
+                ModcobFreq.SelectedIndex = 1
                 ModnumFreq.Value = Mod2.ModFSK.FSKRate
             Case "PM"
                 ModlabDepth.Text = "Phase Dev"
@@ -197,7 +204,8 @@ Partial Public Class MDIParentForm
         IsSendOK = True
     End Sub
     ''' <summary>
-    ''' Fills the sweep controls from Sweep1, with IsSendOK False while they are set.
+    ''' Fills the sweep controls from Sweep1, with IsSendOK False while they are set. The unit
+    ''' handlers then do not run, so the units' factors are set here.
     ''' </summary>
     Sub LoadSweep1()
         IsSendOK = False
@@ -211,14 +219,18 @@ Partial Public Class MDIParentForm
         ' The trigger button is only ever shown here, never hidden. With any other source its
         ' visibility stays as it was.
         If Sweep1.Source = "MAN" Then
+            SweepcobSource.SelectedIndex = 1
             SweepbutTrigger.Visible = True
         End If
         SweepcobType.Text = Sweep1.Type
         SweepcobStart.SelectedIndex = 2
+        sweStartUnit = 1
         SweepnumStart.Value = Sweep1.StartValue
         SweepcobStop.SelectedIndex = 2
+        sweStopUnit = 1
         SweepnumStop.Value = Sweep1.StopValue
         SweepcobSWPTime.SelectedIndex = 1
+        sweTimeUnit = 1
         SweepnumSWPTime.Value = Sweep1.SweepTime
         If Sweep1.MarkerON = "ON" Then
             SweeprbMarker.Checked = True
@@ -232,6 +244,7 @@ Partial Public Class MDIParentForm
         ' The marker unit and value are loaded whether or not the marker is on. Only Enabled
         ' follows MarkerON.
         SweepcobMarker.SelectedIndex = 2
+        sweMarkUnit = 1
         SweepnumMarker.Value = Sweep1.Marker
         IsSendOK = True
     End Sub
@@ -249,14 +262,18 @@ Partial Public Class MDIParentForm
         SweepcobSource.Text = Sweep2.Source
 
         If Sweep2.Source = "MAN" Then
+            SweepcobSource.SelectedIndex = 1
             SweepbutTrigger.Visible = True
         End If
         SweepcobType.Text = Sweep2.Type
         SweepcobStart.SelectedIndex = 2
+        sweStartUnit = 1
         SweepnumStart.Value = Sweep2.StartValue
         SweepcobStop.SelectedIndex = 2
+        sweStopUnit = 1
         SweepnumStop.Value = Sweep2.StopValue
         SweepcobSWPTime.SelectedIndex = 1
+        sweTimeUnit = 1
         SweepnumSWPTime.Value = Sweep2.SweepTime
         If Sweep2.MarkerON = "ON" Then
             SweeprbMarker.Checked = True
@@ -268,12 +285,15 @@ Partial Public Class MDIParentForm
             SweepnumMarker.Enabled = False
         End If
         SweepcobMarker.SelectedIndex = 2
+        sweMarkUnit = 1
         SweepnumMarker.Value = Sweep2.Marker
         IsSendOK = True
     End Sub
     ''' <summary>
     ''' Fills the burst controls from Burst1. BurstcobPeriod's index is set before IsSendOK is
-    ''' cleared, so that one change happens while the flag still holds its earlier value.
+    ''' cleared, so that one change happens while the flag still holds its earlier value. A
+    ''' channel change calls this with the flag already False, so the units' decimal places and
+    ''' factors are set here too.
     ''' </summary>
     Sub LoadBurst1()
         BurstcobPeriod.SelectedIndex = 2
@@ -304,8 +324,12 @@ Partial Public Class MDIParentForm
 
         End If
         BurstnumCycle.Value = Burst1.Cycles
+        BurstnumPeriod.DecimalPlaces = 6
+        burPerUnit = 1
         BurstnumPeriod.Value = Burst1.Period
         BurstcobDelay.SelectedIndex = 3
+        BurstnumDelay.DecimalPlaces = 9
+        burDelUnit = 1
         BurstnumDelay.Value = Burst1.Delay
         IsSendOK = True
     End Sub
@@ -341,8 +365,12 @@ Partial Public Class MDIParentForm
 
         End If
         BurstnumCycle.Value = Burst2.Cycles
+        BurstnumPeriod.DecimalPlaces = 6
+        burPerUnit = 1
         BurstnumPeriod.Value = Burst2.Period
         BurstcobDelay.SelectedIndex = 3
+        BurstnumDelay.DecimalPlaces = 9
+        burDelUnit = 1
         BurstnumDelay.Value = Burst2.Delay
         IsSendOK = True
     End Sub
