@@ -59,10 +59,19 @@ Friend Module Ui
     Public ReadOnly Port As String = If(Environment.GetEnvironmentVariable("AFG_PORT"), "/dev/ttyUSB0")
     Public ReadOnly SilentPort As String = If(Environment.GetEnvironmentVariable("AFG_SILENT_PORT"), "/dev/ttyUSB9")
 
-    ''' <summary>Shows the main window and connects as its user does: Connect, pick the port, OK.</summary>
-    Public Function Connect(Optional ByVal portName As String = Nothing) As Boolean
+    ''' <summary>
+    ''' Shows the main window and connects as its user does: Connect, pick the port, OK. Connect
+    ''' reads the instrument's settings back, so the stand-in is reset (*RST) first unless keepState.
+    ''' </summary>
+    Public Function Connect(Optional ByVal portName As String = Nothing, Optional ByVal keepState As Boolean = False) As Boolean
         App.MDIParentForm.Show()
         Pump()
+        If portName Is Nothing And Not keepState Then
+            AFG.Disconnect()
+            AFG.Portname = Port
+            AFG.Connect()
+            AFG.SendCMD("*RST")
+        End If
         App.ConForm.Show()
         App.ConForm.cobCOM.Text = If(portName, Port)
         App.ConForm.ButtOK.PerformClick()
