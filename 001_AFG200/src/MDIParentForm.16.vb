@@ -130,7 +130,7 @@ Partial Public Class MDIParentForm
                     AFG.SendCMD("OUTP1:SYNC:POLarity " & BurstcobTrigOUT.Text)
                     Burst1.TRIGout = BurstcobTrigOUT.Text
                 Else
-                    AFG.SendCMD("OUTP1:SYNC:POLarity " & BurstcobTrigOUT.Text)
+                    AFG.SendCMD("OUTP2:SYNC:POLarity " & BurstcobTrigOUT.Text)
                     Burst2.TRIGout = BurstcobTrigOUT.Text
                 End If
 

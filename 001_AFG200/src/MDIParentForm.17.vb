@@ -271,6 +271,9 @@ Partial Public Class MDIParentForm
                     ' IsSendOK is restored before the previews are redrawn. The reset only runs
                     ' while the device is connected and no other update is in progress.
                     IsSendOK = True
+                    ' The load put the window back on the channel 1 tab while sending was off, so
+                    ' the tab's own handler is run here to take up channel 1's command prefix.
+                    TabControl1_SelectedIndexChanged(sender, e)
                     DrawPic(Pic1.CreateGraphics, 1)
                     DrawPic(Pic2.CreateGraphics, 2)
                 End If
@@ -346,6 +349,9 @@ Partial Public Class MDIParentForm
                         LoadForm.LoadData(word_array)
                         LoadForm.ShowDialog(Me)
                         IsSendOK = True
+                        ' The replay picks the saved channel tab while sending is off, so the tab's
+                        ' own handler is run here to take up that channel's command prefix.
+                        TabControl1_SelectedIndexChanged(sender, e)
                     End If
                 Catch ex As Exception
                     IsSendOK = True
