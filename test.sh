@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=()
-for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat; do
+for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat groff-base ghostscript xpdf xchm; do
     dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then
