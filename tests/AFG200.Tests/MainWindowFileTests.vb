@@ -190,4 +190,26 @@ Public Class MainWindowFileTests
                    Assert.False(AFG.IsOpen)
                End Sub)
     End Sub
+    <Fact>
+    Public Sub HelpContentsOpensHelpPdf()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath, "afg-help-" & Guid.NewGuid.ToString("N"))
+        Dim viewer As String = IO.Path.Combine(dir, "viewer"), record As String = IO.Path.Combine(dir, "record")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > " & record & vbLf)
+        Process.Start("chmod", "+x " & viewer).WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
+        Ui.Run(Sub()
+                   Ui.App.MDIParentForm.Show()
+                   Ui.App.MDIParentForm.ContentsToolStripMenuItem.PerformClick()
+                   For i As Integer = 1 To 50
+                       If IO.File.Exists(record) Then Exit For
+                       Ui.Pump(100)
+                   Next
+               End Sub)
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
+        ' The viewer gets the program's folder joined with Help.pdf, which the build puts there.
+        Assert.Equal(IO.Path.Combine(Application.StartupPath, "Help.pdf"), IO.File.ReadAllText(record).Trim)
+        Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(MDIParentForm).Assembly.Location), "Help.pdf")))
+        IO.Directory.Delete(dir, True)
+    End Sub
 End Class
