@@ -46,6 +46,7 @@ Public Class MainWindowFileTests
                    f.SweepnumMarker.Value = 700
                    f.SweepcobSource.SelectedIndex = 1
                    f.SweepbutTrigger.PerformClick()
+                   ' The instrument keeps a manual trigger's header with an empty value.
                    Assert.Equal({"200", "3000", "0.25", "LOG", "1", "700", "MAN", ""},
                                 {Ask("sour1:freq:start?"), Ask("sour1:freq:stop?"), Ask("sour1:swe:time?"), Ask("sour1:swe:spac?"),
                                  Ask("sour1:mark?"), Ask("sour1:mark:freq?"), Ask("sour1:swe:sour?"), Ask("sour1:swe:trig:man?")})
@@ -57,6 +58,7 @@ Public Class MainWindowFileTests
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
     End Sub
+
     <Fact>
     Public Sub BurstTabSendsItsSettingsForChannel2()
         Ui.Run(Sub()
