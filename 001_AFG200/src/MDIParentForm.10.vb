@@ -36,10 +36,12 @@ Partial Public Class MDIParentForm
                             'Period
                             AFG.Delay(100)
                             AFG.SendQuery("sour1:burst:int:per?", per)
-                            ' The unit box is fixed to index 2 before the number is written, so
-                            ' the read-back period is always shown against that unit index,
-                            ' whatever the user had picked.
+                            ' The unit box is fixed to index 2 (seconds) before the number is
+                            ' written, so the read-back period is always shown in seconds,
+                            ' whatever the user had picked. The box's own handler does not run
+                            ' while sending is off, so its factor is set here with it.
                             BurstcobPeriod.SelectedIndex = 2
+                            burPerUnit = 1
                             ' Val yields 0 when the reply has no leading number, so a failed query
                             ' shows 0 instead of throwing.
                             BurstnumPeriod.Value = Val(per)
@@ -48,6 +50,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour1:burst:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst1.Delay = Val(del)
                             AFG.Delay(100)
@@ -61,11 +64,13 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burst:int:per?", per)
                             BurstcobPeriod.SelectedIndex = 2
+                            burPerUnit = 1
                             BurstnumPeriod.Value = Val(per)
                             Burst2.Period = Val(per)
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burst:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst2.Delay = Val(del)
                             AFG.Delay(100)
@@ -85,6 +90,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour1:burs:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst1.Delay = Val(del)
                             AFG.Delay(100)
@@ -98,6 +104,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burs:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst2.Delay = Val(del)
                             AFG.Delay(100)

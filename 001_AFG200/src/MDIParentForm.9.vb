@@ -430,10 +430,12 @@ Partial Public Class MDIParentForm
                     End If
                     Me.SweepnumMarker.Enabled = True
                     SweepcobMarker.Enabled = True
-                    ' The unit combo is set to index 2 before the value is loaded, so the number
-                    ' is shown against that unit.
+                    ' The unit combo is set to index 2 (Hz) before the value is loaded, so the
+                    ' number is shown against that unit; its handler does not run while sending is
+                    ' off, so its factor is set here with it.
                     AFG.SendQuery(Channel & "mark:freq?", ans)
                     SweepcobMarker.SelectedIndex = 2
+                    sweMarkUnit = 1
                     ' Val returns 0 for a reply with no leading number. A value outside the
                     ' control's Minimum or Maximum throws, and the Catch below handles it with the
                     ' stored marker left unchanged.
