@@ -43,6 +43,9 @@ Public Class MainWindowFileTests
                    f.SweepnumSWPTime.Value = 250
                    f.SweepcobType.SelectedIndex = 1
                    MouseClick(f.SweeprbMarker)
+                   f.SweepcobMarker.SelectedIndex = 3
+                   MouseClick(f.SweeprbMarker)
+                   MouseClick(f.SweeprbMarker)
                    f.SweepnumMarker.Value = 700
                    f.SweepcobSource.SelectedIndex = 1
                    f.SweepbutTrigger.PerformClick()
@@ -70,17 +73,24 @@ Public Class MainWindowFileTests
                    Assert.Equal({"0", "1"}, {Ask("sour1:burs:stat?"), Ask("sour2:burs:stat?")})
                    f.BurstnumCycle.Value = 5
                    f.BurstnumPhase.Value = 90
-                   f.BurstnumPeriod.Value = 0.02D
-                   f.BurstnumDelay.Value = 0.001D
+                   f.BurstcobPeriod.SelectedIndex = 1
+                   f.BurstnumPeriod.Value = 30
+                   Assert.Equal("0.03", Ask("sour2:burs:int:per?"))
+                   f.BurstcobDelay.SelectedIndex = 2
                    MouseClick(f.BurstrbTrigOUT)
                    f.BurstcobTrigOUT.SelectedIndex = 1
                    f.BurstcobSource.SelectedIndex = 1
-                   f.BurstbutTrigger.PerformClick()
-                   Assert.Equal({"5", "90", "0.02", "0.001", "MARK", "INV", "NORM", "MAN", ""},
-                                {Ask("sour2:burs:ncyc?"), Ask("sour2:burs:phas?"), Ask("sour2:burs:int:per?"), Ask("sour2:burs:trig:del?"),
-                                 Ask("outp2:sync:mode?"), Ask("outp2:sync:pol?"), Ask("outp1:sync:pol?"), Ask("sour2:burs:trig:sour?"), Ask("sour2:burs:trig:man?")})
-                   Assert.Equal(0.001D, f.BurstnumDelay.Value)
                    Assert.True(f.BurstbutTrigger.Visible)
+                   f.BurstbutTrigger.PerformClick()
+                   Assert.Equal({"MAN", ""}, {Ask("sour2:burs:trig:sour?"), Ask("sour2:burs:trig:man?")})
+                   ' Back to IMM, the period and delay are read back and shown in seconds.
+                   f.BurstcobSource.SelectedIndex = 0
+                   f.BurstnumPeriod.Value = 0.02D
+                   f.BurstnumDelay.Value = 0.001D
+                   Assert.Equal({"5", "90", "0.02", "0.001", "MARK", "INV", "NORM", "IMM"},
+                                {Ask("sour2:burs:ncyc?"), Ask("sour2:burs:phas?"), Ask("sour2:burs:int:per?"), Ask("sour2:burs:trig:del?"),
+                                 Ask("outp2:sync:mode?"), Ask("outp2:sync:pol?"), Ask("outp1:sync:pol?"), Ask("sour2:burs:trig:sour?")})
+                   Assert.Equal(0.001D, f.BurstnumDelay.Value)
                    f.BurstbutStatOFF.PerformClick()
                    Assert.Equal("0", Ask("sour2:burs:stat?"))
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
