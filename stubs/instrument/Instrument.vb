@@ -128,7 +128,9 @@ Module Instrument
                     Reply(Limits(key.Substring(key.IndexOf(":") + 1) & " " & arg.ToUpper))
                 ElseIf query Then
                     Reply(Answer(If(Settings.ContainsKey(key), Settings(key), "0")))
-                Else
+                ElseIf arg <> "" Or Not Settings.ContainsKey(key) Then
+                    ' A setting sent without its value is refused (missing parameter) and keeps
+                    ' what it holds; a bare command, such as a manual trigger, is kept empty.
                     Settings(key) = arg
                 End If
         End Select
