@@ -151,6 +151,9 @@ Public Class MainWindowFileTests
         Ui.Run(Sub()
                    Assert.True(Ui.Connect())
                    Dim f As MDIParentForm = Ui.App.MDIParentForm
+                   f.TabControl2.SelectedIndex = 3
+                   f.BurstbutStatON.PerformClick()
+                   f.BurstnumCycle.Value = 5
                    f.TabControl1.SelectedIndex = 1
                    f.TabControl2.SelectedIndex = 2
                    f.SweepbutStatON.PerformClick()
@@ -162,7 +165,7 @@ Public Class MainWindowFileTests
                    f.NewToolStripButton.PerformClick()
                    AnswerFileDialog(file)
                    f.OpenToolStripMenuItem.PerformClick()
-                   Assert.Equal({"1", "250"}, {Ask("sour2:swe:stat?"), Ask("sour2:freq:start?")})
+                   Assert.Equal({"1", "250", "1", "5"}, {Ask("sour2:swe:stat?"), Ask("sour2:freq:start?"), Ask("sour1:burs:stat?"), Ask("sour1:burs:ncyc?")})
                    Assert.Equal("ON", f.SweepbutStatON.Text)
                    Assert.Equal(250D, f.SweepnumStart.Value)
                    ' The window is on channel 2 again, and so are its commands.
