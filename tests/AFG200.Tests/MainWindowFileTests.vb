@@ -121,6 +121,7 @@ Public Class MainWindowFileTests
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
     End Sub
+
     <Fact>
     Public Sub PresetResetsTheInstrumentAndTheWindow()
         Ui.Run(Sub()
