@@ -1770,7 +1770,7 @@ Partial Class MDIParentForm
         '
         Me.ModcobType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ModcobType.FormattingEnabled = True
-        Me.ModcobType.Items.AddRange(New Object() {"AM", "FM", "PM", "FSK", "SUM"})
+        Me.ModcobType.Items.AddRange(New Object() {"AM", "FM", "FSK", "PM", "SUM"})
         Me.ModcobType.Location = New System.Drawing.Point(78, 14)
         Me.ModcobType.Name = "ModcobType"
         Me.ModcobType.Size = New System.Drawing.Size(80, 20)
