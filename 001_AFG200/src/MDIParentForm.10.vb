@@ -277,7 +277,7 @@ Partial Public Class MDIParentForm
                     Case 3
                         Call SendWaveform("source1", "pulse")
                         Call AblePulse1()
-                        ch1DutySymmNum.Value = ChannelOne.PulseWidth
+                        ch1DutySymmNum.Value = ChannelOne.PulseWidth / WidthUnit1
                     Case 4
                         Call SendWaveform("source1", "noise")
                         Call AbleNoise1()

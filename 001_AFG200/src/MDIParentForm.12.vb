@@ -125,7 +125,7 @@ Partial Public Class MDIParentForm
                     Case 3
                         SendWaveform("source2", "pulse")
                         AblePulse2()
-                        ch2DutySymmNum.Value = ChannelTwo.PulseWidth
+                        ch2DutySymmNum.Value = ChannelTwo.PulseWidth / WidthUnit2
                     Case 4
                         SendWaveform("source2", "noise")
                         AbleNoise2()
