@@ -356,6 +356,9 @@ Partial Public Class MDIParentForm
 
     Private Sub CplRbFreq_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CplRbFreq.MouseClick
         Try
+            ' Mono's RadioButton turns Checked over on a click even with AutoCheck off, before this
+            ' event; the flag holds the state before the click.
+            CplRbFreq.Checked = FreqCpl
             If IsSendOK = True Then
                 IsSendOK = False
                 If CplRbFreq.Checked = True Then  '-------Cancel Freq Couple
@@ -468,6 +471,7 @@ Partial Public Class MDIParentForm
 
     Private Sub CplRbAmpl_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CplRbAmpl.MouseClick
         Try
+            CplRbAmpl.Checked = AmpCpl
             If IsSendOK = True Then
                 IsSendOK = False
                 ' Clicking a checked button turns amplitude coupling off; clicking an unchecked

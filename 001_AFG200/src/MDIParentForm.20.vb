@@ -5,6 +5,7 @@ Partial Public Class MDIParentForm
 
     Private Sub CplRbTrack_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CplRbTrack.MouseClick
         Try
+            CplRbTrack.Checked = TrackCpl
             ' IsSendOK stays False while this handler runs. Control values set below raise their
             ' change events, and handlers gated on the flag skip sending, so only the track
             ' command reaches the instrument.
@@ -441,6 +442,9 @@ Partial Public Class MDIParentForm
 
     Private Sub SYNCONOFF_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SYNCONOFF.MouseClick
         Try
+            ' Mono's RadioButton turns Checked over on a click even with AutoCheck off, before this
+            ' event; OutputSYNC holds the state before the click.
+            SYNCONOFF.Checked = (ChannelOne.OutputSYNC = "ON")
             If IsSendOK Then
                 IsSendOK = False
                 ' Checked holds the state before this click. Sync off disables both sync source
