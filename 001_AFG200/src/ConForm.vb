@@ -75,6 +75,9 @@ Public Class ConForm
                     MDIParentForm.Channel2.Parent = MDIParentForm.TabControl1
                     DrawPic2 = True
                     MDIParentForm.OutputbutCH2ON.Enabled = True
+                    MDIParentForm.OutputbutCH2OFF.Enabled = True
+                    MDIParentForm.OutputbutSYNCCH2.Enabled = True
+                    MDIParentForm.OutputbutSYNCCH1.Enabled = True
                     MDIParentForm.Pic1.Height = 264
                     MDIParentForm.Pic2.Show()
                     MDIParentForm.GroupBox3.Enabled = True
