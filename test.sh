@@ -21,8 +21,10 @@ if [ -z "${DISPLAY:-}" ]; then
     sleep 2
 fi
 export AFG_PORT="${AFG_PORT:-/dev/ttyUSB0}" AFG_SILENT_PORT="${AFG_SILENT_PORT:-/dev/ttyUSB9}"
+export AFG_PORT_125="${AFG_PORT_125:-/dev/ttyUSB8}"
 stubs/instrument/run.sh "$AFG_PORT" &
 stubs/instrument/run.sh "$AFG_SILENT_PORT" silent &
+stubs/instrument/run.sh "$AFG_PORT_125" AFG-2125P &
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 sleep 2
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"

@@ -58,6 +58,8 @@ Friend Module Ui
     ''' <summary>The instrument stand-in's port, and one where nothing answers (test.sh starts both).</summary>
     Public ReadOnly Port As String = If(Environment.GetEnvironmentVariable("AFG_PORT"), "/dev/ttyUSB0")
     Public ReadOnly SilentPort As String = If(Environment.GetEnvironmentVariable("AFG_SILENT_PORT"), "/dev/ttyUSB9")
+    ''' <summary>A one-channel model with the power group (AFG-2125P), that test.sh starts as well.</summary>
+    Public ReadOnly Port125 As String = If(Environment.GetEnvironmentVariable("AFG_PORT_125"), "/dev/ttyUSB8")
 
     ''' <summary>Shows the main window and connects as its user does: Connect, pick the port, OK.</summary>
     Public Function Connect(Optional ByVal portName As String = Nothing) As Boolean

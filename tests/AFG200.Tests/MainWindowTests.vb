@@ -1,0 +1,180 @@
+''' <summary>
+''' The main window's instrument jobs (channel tabs, Output tab, MOD tab) against the instrument
+''' stand-in: a value set through a control as its user sets it, then what the instrument holds
+''' and what the form shows.
+''' </summary>
+Public Class MainWindowTests
+    ''' <summary>Shows the main window and connects, with no coupling left over from another test.</summary>
+    Private Shared Function Connect(Optional ByVal portName As String = Nothing) As MDIParentForm
+        FreqCpl = False : AmpCpl = False : TrackCpl = False
+        Assert.True(Ui.Connect(portName))
+        Return Ui.App.MDIParentForm
+    End Function
+
+    ''' <summary>What the instrument answers to a query.</summary>
+    Private Shared Function Q(ByVal query As String) As String
+        Dim reply As String = ""
+        AFG.SendQuery(query, reply)
+        Return reply.Trim
+    End Function
+
+    ''' <summary>A mouse click as the control gets it from the window system: Click, then MouseClick.</summary>
+    Private Shared Sub Click(ByVal c As Control)
+        For Each name As String In {"OnClick", "OnMouseClick"}
+            Dim m As Reflection.MethodInfo = c.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            m.Invoke(c, {If(name = "OnClick", EventArgs.Empty, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+        Next
+    End Sub
+
+    ''' <summary>The number of pixels of the trace's colour in a preview picture as it paints.</summary>
+    Private Shared Function Trace(ByVal pic As PictureBox, ByVal colour As Color) As Integer
+        Dim shot As New Bitmap(pic.Width, pic.Height)
+        pic.DrawToBitmap(shot, New Rectangle(0, 0, shot.Width, shot.Height))
+        Dim n As Integer = 0
+        For x As Integer = 0 To shot.Width - 1 Step 2
+            For y As Integer = 0 To shot.Height - 1
+                If shot.GetPixel(x, y).ToArgb = colour.ToArgb Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    <Fact>
+    Public Sub ChannelTabsSendEachSettingAndShowTheInstrumentsValue()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   Dim sine As Integer = Trace(f.Pic1, Color.Yellow)
+                   Assert.True(sine > 100, "the preview draws the sine")
+                   f.Ch1PhaseNum.Value = 90
+                   Assert.Equal("90", Q("sour1:phase?"))
+                   f.CH1cobWaveform.SelectedIndex = 1
+                   Assert.Equal("SQU", Q("sour1:func?"))
+                   Assert.NotEqual(sine, Trace(f.Pic1, Color.Yellow))
+                   f.ch1DutySymmNum.Value = 30
+                   Assert.Equal("30", Q("sour1:squ:dcyc?"))
+                   f.Ch1cobFreq.SelectedIndex = 3
+                   f.Ch1FreqNum.Value = 2.5D
+                   Assert.Equal(2500.0, Val(Q("sour1:freq?")))
+                   Assert.Equal(2.5D, f.Ch1FreqNum.Value)
+                   f.Ch1cobAmpl.SelectedIndex = 0
+                   f.Ch1AmplNum.Value = 500
+                   Assert.Equal(0.5, Val(Q("sour1:amp?")))
+                   f.Ch1DCNum.Value = 0.2D
+                   Assert.Equal(0.2, Val(Q("sour1:dco?")))
+                   f.Ch1cobLoad.SelectedIndex = 1
+                   Assert.Equal("INF", Q("outp1:load?"))
+                   f.RampToolStripButton.PerformClick()
+                   Assert.Equal("RAMP", Q("sour1:func?"))
+                   f.ch1DutySymmNum.Value = 20
+                   Assert.Equal(20.0, Val(Q("sour1:ramp:symm?")))
+                   ' The width shows in the unit picked, also on coming back to Pulse.
+                   f.PulseleToolStripMenuItem.PerformClick()
+                   Assert.Equal("PULS", Q("sour1:func?"))
+                   f.CH1cobWidth.SelectedIndex = 1
+                   f.ch1DutySymmNum.Value = 20
+                   Assert.Equal(0.00002, Val(Q("sour1:pulse:width?")))
+                   f.SineToolStripMenuItem.PerformClick()
+                   f.PulseToolStripButton.PerformClick()
+                   Assert.Equal(20D, Math.Round(f.ch1DutySymmNum.Value, 3))
+                   f.TabControl1.SelectedIndex = 1
+                   f.SquareToolStripButton.PerformClick()
+                   f.Ch2AmplNum.Value = 2
+                   Assert.Equal("SQU", Q("sour2:func?"))
+                   Assert.Equal("2", Q("sour2:amp?"))
+                   Assert.Equal("PULS", Q("sour1:func?"))
+                   Assert.True(Trace(f.Pic2, Color.YellowGreen) > 100, "the second preview draws its channel")
+                   Assert.Empty(Ui.Messages.Where(Function(m) m.Contains("Exception")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OutputTabSwitchesOutputsSyncAndCoupling()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.OutputbutCH1ON.PerformClick()
+                   f.OutputbutCH2ON.PerformClick()
+                   f.OutputbutCH2OFF.PerformClick()
+                   Assert.Equal({"1", "0"}, {Q("outp1?"), Q("outp2?")})
+                   Assert.Equal({"ON", "OFF"}, {f.OutputbutCH1ON.Text, f.OutputbutCH2OFF.Text})
+                   Click(f.SYNCONOFF)
+                   f.OutputbutSYNCCH2.PerformClick()
+                   Assert.Equal({"1", "CH2"}, {Q("outp:sync?"), Q("outp:sync:sour?")})
+                   Assert.True(f.SYNCONOFF.Checked)
+                   Click(f.CplRbFreq)
+                   Assert.Equal("RATIO", Q("sour1:freq:coup:mode?"))
+                   f.Ch1FreqNum.Value = 5000
+                   Assert.Equal(5000D, f.Ch2FreqNum.Value)
+                   Click(f.CplRbAmpl)
+                   Assert.Equal("1", Q("sour1:amp:coup:stat?"))
+                   f.Ch1AmplNum.Value = 2
+                   Assert.Equal(2D, f.Ch2AmplNum.Value)
+                   Assert.True(f.CplRbFreq.Checked And f.CplRbAmpl.Checked)
+                   Click(f.CplRbTrack)
+                   Assert.Equal("1", Q("sour1:track?"))
+                   Assert.Equal({True, False, False}, {f.CplRbTrack.Checked, f.CplRbFreq.Checked, f.CplRbAmpl.Checked})
+                   Click(f.CplRbTrack)
+                   Click(f.SYNCONOFF)
+                   Assert.Equal({"0", "0"}, {Q("sour1:track?"), Q("outp:sync?")})
+                   Assert.False(f.CplRbTrack.Checked Or f.SYNCONOFF.Checked)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ModTabSendsTypeSourceDepthFrequencyAndShape()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.TabControl2.SelectedIndex = 1
+                   f.ModbutstatON.PerformClick()
+                   Assert.Equal("1", Q("sour1:am:stat?"))
+                   f.ModcobType.SelectedIndex = 3
+                   Assert.Equal({"PM", "1"}, {f.ModcobType.Text, Q("sour1:pm:stat?")})
+                   f.ModnumDepth.Value = 90
+                   Assert.Equal({"90", "100"}, {Q("sour1:pm:dev?"), Q("sour1:fsk:freq?")})
+                   f.ModcobFreq.SelectedIndex = 2
+                   f.ModnumFreq.Value = 2
+                   Assert.Equal(2000.0, Val(Q("sour1:pm:int:freq?")))
+                   Assert.Equal(2D, f.ModnumFreq.Value)
+                   f.ModcobShape.SelectedIndex = 2
+                   Assert.Equal("TRI", Q("sour1:pm:int:func?"))
+                   f.ModrbEXT.Checked = True
+                   Assert.Equal("EXT", Q("sour1:pm:sour?"))
+                   f.ModbutStatOFF.PerformClick()
+                   Assert.Equal("0", Q("sour1:pm:stat?"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WaveformIsRefusedUnderModulationSweepAndBurst()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   For Each mode As Button In {f.ModbutstatON, f.SweepbutStatON, f.BurstbutStatON}
+                       f.TabControl2.SelectedTab = CType(mode.Parent, TabPage)
+                       mode.PerformClick()
+                       f.CH1cobWaveform.SelectedIndex = 4
+                       Assert.Equal({"Sin", "SIN"}, {f.CH1cobWaveform.Text, Q("sour1:func?")})
+                   Next
+                   Ui.Pump()
+                   For Each name As String In {"Modulation", "Sweep", "Burst"}
+                       Assert.Contains(name & " function can not be performed under current setting.", Ui.Messages)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OneChannelModelDropsChannel2AndPModelsSwitchThePowerSupply()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect(Ui.Port125)
+                   Assert.Equal(1, f.TabControl1.TabPages.Count)
+                   Assert.False(f.Pic2.Visible Or f.OutputbutCH2ON.Enabled Or f.GroupBox3.Enabled)
+                   Assert.True(f.GroupBox2.Visible)
+                   f.OutputbutPowerON.PerformClick()
+                   f.PowerRB1.Checked = True
+                   Assert.Equal({"1", "3.3VDC"}, {Q("vout?"), Q("vset?")})
+                   ' A two-channel model connected next gets its second channel back.
+                   Connect()
+                   Assert.Equal(2, f.TabControl1.TabPages.Count)
+                   Assert.True(f.Pic2.Visible And f.OutputbutCH2OFF.Enabled And f.OutputbutSYNCCH1.Enabled)
+                   Assert.False(f.GroupBox2.Visible)
+               End Sub)
+    End Sub
+End Class
