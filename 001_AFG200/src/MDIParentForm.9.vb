@@ -348,6 +348,9 @@ Partial Public Class MDIParentForm
     Private Sub BurstrbTrigOUT_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BurstrbTrigOUT.MouseClick
         Dim ans As String = ""
         Try
+            ' Mono's RadioButton turns Checked over on a click even with AutoCheck off, before this
+            ' event; TRIGoutON holds the state before the click.
+            BurstrbTrigOUT.Checked = (If(TabControl1.SelectedIndex = 0, Burst1.TRIGoutON, Burst2.TRIGoutON) = "MARK")
             ' The polarity selector is enabled or disabled even when the guard blocks sending.
             If Not BurstrbTrigOUT.Checked Then
                 BurstcobTrigOUT.Enabled = True
@@ -417,6 +420,7 @@ Partial Public Class MDIParentForm
     Private Sub SweeprbMarker_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SweeprbMarker.MouseClick
         Dim ans As String = ""
         Try
+            SweeprbMarker.Checked = (If(TabControl1.SelectedIndex = 0, Sweep1.MarkerON, Sweep2.MarkerON) = "ON")
             If IsSendOK Then
                 IsSendOK = False
                 If Not SweeprbMarker.Checked Then

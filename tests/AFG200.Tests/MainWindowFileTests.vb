@@ -2,18 +2,6 @@
 ''' The main window's Sweep, Burst, ARB, File and Help jobs against the instrument stand-in.
 ''' </summary>
 Public Class MainWindowFileTests
-    ''' <summary>What the instrument now answers to a query.</summary>
-    Private Shared Function Ask(ByVal query As String) As String
-        Dim reply As String = ""
-        AFG.SendQuery(query, reply)
-        Return reply.Trim
-    End Function
-
-    ''' <summary>Clicks a control whose handler listens to MouseClick, as the user's click does.</summary>
-    Private Shared Sub MouseClick(ByVal c As Control)
-        c.GetType.GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
-    End Sub
-
     ''' <summary>Answers the next file dialog as its user does: types the file name, clicks Save or Open.</summary>
     Private Shared Sub AnswerFileDialog(ByVal fileName As String)
         Dim timer As New Timer With {.Interval = 100}
@@ -34,29 +22,29 @@ Public Class MainWindowFileTests
                    Dim f As MDIParentForm = Ui.App.MDIParentForm
                    f.TabControl2.SelectedIndex = 2
                    f.SweepbutStatON.PerformClick()
-                   Assert.Equal("1", Ask("sour1:swe:stat?"))
-                   Assert.Equal("MARK", Ask("outp1:sync:mode?"))
+                   Assert.Equal("1", Ui.Ask("sour1:swe:stat?"))
+                   Assert.Equal("MARK", Ui.Ask("outp1:sync:mode?"))
                    Assert.Equal("ON", f.SweepbutStatON.Text)
                    f.SweepnumStart.Value = 200
                    f.SweepnumStop.Value = 3000
                    f.SweepcobSWPTime.SelectedIndex = 0
                    f.SweepnumSWPTime.Value = 250
                    f.SweepcobType.SelectedIndex = 1
-                   MouseClick(f.SweeprbMarker)
+                   Ui.Click(f.SweeprbMarker)
                    f.SweepcobMarker.SelectedIndex = 3
-                   MouseClick(f.SweeprbMarker)
-                   MouseClick(f.SweeprbMarker)
+                   Ui.Click(f.SweeprbMarker)
+                   Ui.Click(f.SweeprbMarker)
                    f.SweepnumMarker.Value = 700
                    f.SweepcobSource.SelectedIndex = 1
                    f.SweepbutTrigger.PerformClick()
                    ' The instrument keeps a manual trigger's header with an empty value.
                    Assert.Equal({"200", "3000", "0.25", "LOG", "1", "700", "MAN", ""},
-                                {Ask("sour1:freq:start?"), Ask("sour1:freq:stop?"), Ask("sour1:swe:time?"), Ask("sour1:swe:spac?"),
-                                 Ask("sour1:mark?"), Ask("sour1:mark:freq?"), Ask("sour1:swe:sour?"), Ask("sour1:swe:trig:man?")})
+                                {Ui.Ask("sour1:freq:start?"), Ui.Ask("sour1:freq:stop?"), Ui.Ask("sour1:swe:time?"), Ui.Ask("sour1:swe:spac?"),
+                                 Ui.Ask("sour1:mark?"), Ui.Ask("sour1:mark:freq?"), Ui.Ask("sour1:swe:sour?"), Ui.Ask("sour1:swe:trig:man?")})
                    Assert.Equal("250.000", f.SweepnumSWPTime.Text)
                    Assert.True(f.SweepbutTrigger.Visible)
                    f.SweepbutStatOFF.PerformClick()
-                   Assert.Equal("0", Ask("sour1:swe:stat?"))
+                   Assert.Equal("0", Ui.Ask("sour1:swe:stat?"))
                    Assert.Equal("OFF", f.SweepbutStatOFF.Text)
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
@@ -70,29 +58,29 @@ Public Class MainWindowFileTests
                    f.TabControl1.SelectedIndex = 1
                    f.TabControl2.SelectedIndex = 3
                    f.BurstbutStatON.PerformClick()
-                   Assert.Equal({"0", "1"}, {Ask("sour1:burs:stat?"), Ask("sour2:burs:stat?")})
+                   Assert.Equal({"0", "1"}, {Ui.Ask("sour1:burs:stat?"), Ui.Ask("sour2:burs:stat?")})
                    f.BurstnumCycle.Value = 5
                    f.BurstnumPhase.Value = 90
                    f.BurstcobPeriod.SelectedIndex = 1
                    f.BurstnumPeriod.Value = 30
-                   Assert.Equal("0.03", Ask("sour2:burs:int:per?"))
+                   Assert.Equal("0.03", Ui.Ask("sour2:burs:int:per?"))
                    f.BurstcobDelay.SelectedIndex = 2
-                   MouseClick(f.BurstrbTrigOUT)
+                   Ui.Click(f.BurstrbTrigOUT)
                    f.BurstcobTrigOUT.SelectedIndex = 1
                    f.BurstcobSource.SelectedIndex = 1
                    Assert.True(f.BurstbutTrigger.Visible)
                    f.BurstbutTrigger.PerformClick()
-                   Assert.Equal({"MAN", ""}, {Ask("sour2:burs:trig:sour?"), Ask("sour2:burs:trig:man?")})
+                   Assert.Equal({"MAN", ""}, {Ui.Ask("sour2:burs:trig:sour?"), Ui.Ask("sour2:burs:trig:man?")})
                    ' Back to IMM, the period and delay are read back and shown in seconds.
                    f.BurstcobSource.SelectedIndex = 0
                    f.BurstnumPeriod.Value = 0.02D
                    f.BurstnumDelay.Value = 0.001D
                    Assert.Equal({"5", "90", "0.02", "0.001", "MARK", "INV", "NORM", "IMM"},
-                                {Ask("sour2:burs:ncyc?"), Ask("sour2:burs:phas?"), Ask("sour2:burs:int:per?"), Ask("sour2:burs:trig:del?"),
-                                 Ask("outp2:sync:mode?"), Ask("outp2:sync:pol?"), Ask("outp1:sync:pol?"), Ask("sour2:burs:trig:sour?")})
+                                {Ui.Ask("sour2:burs:ncyc?"), Ui.Ask("sour2:burs:phas?"), Ui.Ask("sour2:burs:int:per?"), Ui.Ask("sour2:burs:trig:del?"),
+                                 Ui.Ask("outp2:sync:mode?"), Ui.Ask("outp2:sync:pol?"), Ui.Ask("outp1:sync:pol?"), Ui.Ask("sour2:burs:trig:sour?")})
                    Assert.Equal(0.001D, f.BurstnumDelay.Value)
                    f.BurstbutStatOFF.PerformClick()
-                   Assert.Equal("0", Ask("sour2:burs:stat?"))
+                   Assert.Equal("0", Ui.Ask("sour2:burs:stat?"))
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
     End Sub
@@ -103,17 +91,17 @@ Public Class MainWindowFileTests
                    Assert.True(Ui.Connect())
                    Dim f As MDIParentForm = Ui.App.MDIParentForm
                    f.ARBToolStripButton.PerformClick()
-                   Assert.Equal("USER", Ask("sour1:func?"))
+                   Assert.Equal("USER", Ui.Ask("sour1:func?"))
                    Assert.True(f.Panel1.Visible)
                    f.Arb1numFreq.Value = 500
-                   Assert.Equal("500", Ask("sour1:freq?"))
+                   Assert.Equal("500", Ui.Ask("sour1:freq?"))
                    Assert.Equal(1000D, f.Arb1numRate.Value)
                    f.Arb1numRate.Value = 4000
-                   Assert.Equal("4000", Ask("sour1:arb:rate?"))
+                   Assert.Equal("4000", Ui.Ask("sour1:arb:rate?"))
                    Assert.Equal(2000D, f.Arb1numFreq.Value)
                    f.ARB1numLength.Value = 100
                    f.ARB1numStart.Value = 10
-                   Assert.Equal("10,100", Ask("sour1:arb:outp?"))
+                   Assert.Equal("10,100", Ui.Ask("sour1:arb:outp?"))
                    Assert.Equal(40D, f.Arb1numFreq.Value)
                    f.Arb1buttWaveEdit.PerformClick()
                    Ui.Pump()
@@ -132,7 +120,7 @@ Public Class MainWindowFileTests
                    f.SweepbutStatON.PerformClick()
                    f.SweepnumStart.Value = 300
                    f.NewToolStripMenuItem.PerformClick()
-                   Assert.Equal({"0", "100"}, {Ask("sour2:swe:stat?"), Ask("sour2:freq:start?")})
+                   Assert.Equal({"0", "100"}, {Ui.Ask("sour2:swe:stat?"), Ui.Ask("sour2:freq:start?")})
                    Assert.Equal("OFF", f.SweepbutStatOFF.Text)
                    Assert.Equal(100D, f.SweepnumStart.Value)
                    ' The window is back on channel 1, and so are its commands.
@@ -140,7 +128,7 @@ Public Class MainWindowFileTests
                    f.TabControl2.SelectedIndex = 2
                    f.SweepbutStatON.PerformClick()
                    f.SweepnumStop.Value = 3000
-                   Assert.Equal({"1", "3000"}, {Ask("sour1:swe:stat?"), Ask("sour1:freq:stop?")})
+                   Assert.Equal({"1", "3000"}, {Ui.Ask("sour1:swe:stat?"), Ui.Ask("sour1:freq:stop?")})
                    Assert.Equal(3000D, f.SweepnumStop.Value)
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
@@ -166,13 +154,13 @@ Public Class MainWindowFileTests
                    f.NewToolStripButton.PerformClick()
                    AnswerFileDialog(file)
                    f.OpenToolStripMenuItem.PerformClick()
-                   Assert.Equal({"1", "250", "1", "5"}, {Ask("sour2:swe:stat?"), Ask("sour2:freq:start?"), Ask("sour1:burs:stat?"), Ask("sour1:burs:ncyc?")})
+                   Assert.Equal({"1", "250", "1", "5"}, {Ui.Ask("sour2:swe:stat?"), Ui.Ask("sour2:freq:start?"), Ui.Ask("sour1:burs:stat?"), Ui.Ask("sour1:burs:ncyc?")})
                    Assert.Equal("ON", f.SweepbutStatON.Text)
                    Assert.Equal(250D, f.SweepnumStart.Value)
                    ' The window is on channel 2 again, and so are its commands.
                    Assert.Equal(1, f.TabControl1.SelectedIndex)
                    f.SweepnumStop.Value = 6000
-                   Assert.Equal("6000", Ask("sour2:freq:stop?"))
+                   Assert.Equal("6000", Ui.Ask("sour2:freq:stop?"))
                    Assert.Equal(6000D, f.SweepnumStop.Value)
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)
@@ -189,7 +177,7 @@ Public Class MainWindowFileTests
                    Assert.True(Ui.Connect())
                    AnswerFileDialog(file)
                    Ui.App.MDIParentForm.OpenToolStripMenuItem.PerformClick()
-                   Assert.Equal({"1000", "1000"}, {Ask("sour1:freq?"), Ask("sour2:freq?")})
+                   Assert.Equal({"1000", "1000"}, {Ui.Ask("sour1:freq?"), Ui.Ask("sour2:freq?")})
                    Assert.Equal(0, Ui.App.MDIParentForm.TabControl1.SelectedIndex)
                    Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
                End Sub)

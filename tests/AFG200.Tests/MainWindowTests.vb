@@ -11,21 +11,6 @@ Public Class MainWindowTests
         Return Ui.App.MDIParentForm
     End Function
 
-    ''' <summary>What the instrument answers to a query.</summary>
-    Private Shared Function Q(ByVal query As String) As String
-        Dim reply As String = ""
-        AFG.SendQuery(query, reply)
-        Return reply.Trim
-    End Function
-
-    ''' <summary>A mouse click as the control gets it from the window system: Click, then MouseClick.</summary>
-    Private Shared Sub Click(ByVal c As Control)
-        For Each name As String In {"OnClick", "OnMouseClick"}
-            Dim m As Reflection.MethodInfo = c.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            m.Invoke(c, {If(name = "OnClick", EventArgs.Empty, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
-        Next
-    End Sub
-
     ''' <summary>The number of pixels of the trace's colour in a preview picture as it paints.</summary>
     Private Shared Function Trace(ByVal pic As PictureBox, ByVal colour As Color) As Integer
         Dim shot As New Bitmap(pic.Width, pic.Height)
@@ -46,42 +31,43 @@ Public Class MainWindowTests
                    Dim sine As Integer = Trace(f.Pic1, Color.Yellow)
                    Assert.True(sine > 100, "the preview draws the sine")
                    f.Ch1PhaseNum.Value = 90
-                   Assert.Equal("90", Q("sour1:phase?"))
+                   Assert.Equal("90", Ui.Ask("sour1:phase?"))
                    f.CH1cobWaveform.SelectedIndex = 1
-                   Assert.Equal("SQU", Q("sour1:func?"))
+                   Assert.Equal("SQU", Ui.Ask("sour1:func?"))
                    Assert.NotEqual(sine, Trace(f.Pic1, Color.Yellow))
                    f.ch1DutySymmNum.Value = 30
-                   Assert.Equal("30", Q("sour1:squ:dcyc?"))
+                   Assert.Equal("30", Ui.Ask("sour1:squ:dcyc?"))
                    f.Ch1cobFreq.SelectedIndex = 3
                    f.Ch1FreqNum.Value = 2.5D
-                   Assert.Equal(2500.0, Val(Q("sour1:freq?")))
+                   Assert.Equal(2500.0, Val(Ui.Ask("sour1:freq?")))
                    Assert.Equal(2.5D, f.Ch1FreqNum.Value)
                    f.Ch1cobAmpl.SelectedIndex = 0
                    f.Ch1AmplNum.Value = 500
-                   Assert.Equal(0.5, Val(Q("sour1:amp?")))
+                   Assert.Equal(0.5, Val(Ui.Ask("sour1:amp?")))
                    f.Ch1DCNum.Value = 0.2D
-                   Assert.Equal(0.2, Val(Q("sour1:dco?")))
+                   Assert.Equal(0.2, Val(Ui.Ask("sour1:dco?")))
                    f.Ch1cobLoad.SelectedIndex = 1
-                   Assert.Equal("INF", Q("outp1:load?"))
+                   Assert.Equal("INF", Ui.Ask("outp1:load?"))
                    f.RampToolStripButton.PerformClick()
-                   Assert.Equal("RAMP", Q("sour1:func?"))
+                   Assert.Equal("RAMP", Ui.Ask("sour1:func?"))
                    f.ch1DutySymmNum.Value = 20
-                   Assert.Equal(20.0, Val(Q("sour1:ramp:symm?")))
+                   Assert.Equal(20.0, Val(Ui.Ask("sour1:ramp:symm?")))
                    ' The width shows in the unit picked, also on coming back to Pulse.
                    f.PulseleToolStripMenuItem.PerformClick()
-                   Assert.Equal("PULS", Q("sour1:func?"))
+                   Assert.Equal("PULS", Ui.Ask("sour1:func?"))
                    f.CH1cobWidth.SelectedIndex = 1
                    f.ch1DutySymmNum.Value = 20
-                   Assert.Equal(0.00002, Val(Q("sour1:pulse:width?")))
+                   Assert.Equal(0.00002, Val(Ui.Ask("sour1:pulse:width?")))
                    f.SineToolStripMenuItem.PerformClick()
                    f.PulseToolStripButton.PerformClick()
                    Assert.Equal(20D, Math.Round(f.ch1DutySymmNum.Value, 3))
                    f.TabControl1.SelectedIndex = 1
                    f.SquareToolStripButton.PerformClick()
+                   f.Ch2cobAmpl.SelectedIndex = 1
                    f.Ch2AmplNum.Value = 2
-                   Assert.Equal("SQU", Q("sour2:func?"))
-                   Assert.Equal("2", Q("sour2:amp?"))
-                   Assert.Equal("PULS", Q("sour1:func?"))
+                   Assert.Equal("SQU", Ui.Ask("sour2:func?"))
+                   Assert.Equal("2", Ui.Ask("sour2:amp?"))
+                   Assert.Equal("PULS", Ui.Ask("sour1:func?"))
                    Assert.True(Trace(f.Pic2, Color.YellowGreen) > 100, "the second preview draws its channel")
                    Assert.Empty(Ui.Messages.Where(Function(m) m.Contains("Exception")))
                End Sub)
@@ -94,27 +80,27 @@ Public Class MainWindowTests
                    f.OutputbutCH1ON.PerformClick()
                    f.OutputbutCH2ON.PerformClick()
                    f.OutputbutCH2OFF.PerformClick()
-                   Assert.Equal({"1", "0"}, {Q("outp1?"), Q("outp2?")})
+                   Assert.Equal({"1", "0"}, {Ui.Ask("outp1?"), Ui.Ask("outp2?")})
                    Assert.Equal({"ON", "OFF"}, {f.OutputbutCH1ON.Text, f.OutputbutCH2OFF.Text})
-                   Click(f.SYNCONOFF)
+                   Ui.Click(f.SYNCONOFF)
                    f.OutputbutSYNCCH2.PerformClick()
-                   Assert.Equal({"1", "CH2"}, {Q("outp:sync?"), Q("outp:sync:sour?")})
+                   Assert.Equal({"1", "CH2"}, {Ui.Ask("outp:sync?"), Ui.Ask("outp:sync:sour?")})
                    Assert.True(f.SYNCONOFF.Checked)
-                   Click(f.CplRbFreq)
-                   Assert.Equal("RATIO", Q("sour1:freq:coup:mode?"))
+                   Ui.Click(f.CplRbFreq)
+                   Assert.Equal("RATIO", Ui.Ask("sour1:freq:coup:mode?"))
                    f.Ch1FreqNum.Value = 5000
                    Assert.Equal(5000D, f.Ch2FreqNum.Value)
-                   Click(f.CplRbAmpl)
-                   Assert.Equal("1", Q("sour1:amp:coup:stat?"))
+                   Ui.Click(f.CplRbAmpl)
+                   Assert.Equal("1", Ui.Ask("sour1:amp:coup:stat?"))
                    f.Ch1AmplNum.Value = 2
                    Assert.Equal(2D, f.Ch2AmplNum.Value)
                    Assert.True(f.CplRbFreq.Checked And f.CplRbAmpl.Checked)
-                   Click(f.CplRbTrack)
-                   Assert.Equal("1", Q("sour1:track?"))
+                   Ui.Click(f.CplRbTrack)
+                   Assert.Equal("1", Ui.Ask("sour1:track?"))
                    Assert.Equal({True, False, False}, {f.CplRbTrack.Checked, f.CplRbFreq.Checked, f.CplRbAmpl.Checked})
-                   Click(f.CplRbTrack)
-                   Click(f.SYNCONOFF)
-                   Assert.Equal({"0", "0"}, {Q("sour1:track?"), Q("outp:sync?")})
+                   Ui.Click(f.CplRbTrack)
+                   Ui.Click(f.SYNCONOFF)
+                   Assert.Equal({"0", "0"}, {Ui.Ask("sour1:track?"), Ui.Ask("outp:sync?")})
                    Assert.False(f.CplRbTrack.Checked Or f.SYNCONOFF.Checked)
                End Sub)
     End Sub
@@ -125,21 +111,21 @@ Public Class MainWindowTests
                    Dim f As MDIParentForm = Connect()
                    f.TabControl2.SelectedIndex = 1
                    f.ModbutstatON.PerformClick()
-                   Assert.Equal("1", Q("sour1:am:stat?"))
+                   Assert.Equal("1", Ui.Ask("sour1:am:stat?"))
                    f.ModcobType.SelectedIndex = 3
-                   Assert.Equal({"PM", "1"}, {f.ModcobType.Text, Q("sour1:pm:stat?")})
+                   Assert.Equal({"PM", "1"}, {f.ModcobType.Text, Ui.Ask("sour1:pm:stat?")})
                    f.ModnumDepth.Value = 90
-                   Assert.Equal({"90", "100"}, {Q("sour1:pm:dev?"), Q("sour1:fsk:freq?")})
+                   Assert.Equal({"90", "100"}, {Ui.Ask("sour1:pm:dev?"), Ui.Ask("sour1:fsk:freq?")})
                    f.ModcobFreq.SelectedIndex = 2
                    f.ModnumFreq.Value = 2
-                   Assert.Equal(2000.0, Val(Q("sour1:pm:int:freq?")))
+                   Assert.Equal(2000.0, Val(Ui.Ask("sour1:pm:int:freq?")))
                    Assert.Equal(2D, f.ModnumFreq.Value)
                    f.ModcobShape.SelectedIndex = 2
-                   Assert.Equal("TRI", Q("sour1:pm:int:func?"))
+                   Assert.Equal("TRI", Ui.Ask("sour1:pm:int:func?"))
                    f.ModrbEXT.Checked = True
-                   Assert.Equal("EXT", Q("sour1:pm:sour?"))
+                   Assert.Equal("EXT", Ui.Ask("sour1:pm:sour?"))
                    f.ModbutStatOFF.PerformClick()
-                   Assert.Equal("0", Q("sour1:pm:stat?"))
+                   Assert.Equal("0", Ui.Ask("sour1:pm:stat?"))
                End Sub)
     End Sub
 
@@ -151,7 +137,7 @@ Public Class MainWindowTests
                        f.TabControl2.SelectedTab = CType(mode.Parent, TabPage)
                        mode.PerformClick()
                        f.CH1cobWaveform.SelectedIndex = 4
-                       Assert.Equal({"Sin", "SIN"}, {f.CH1cobWaveform.Text, Q("sour1:func?")})
+                       Assert.Equal({"Sin", "SIN"}, {f.CH1cobWaveform.Text, Ui.Ask("sour1:func?")})
                    Next
                    Ui.Pump()
                    For Each name As String In {"Modulation", "Sweep", "Burst"}
@@ -169,7 +155,7 @@ Public Class MainWindowTests
                    Assert.True(f.GroupBox2.Visible)
                    f.OutputbutPowerON.PerformClick()
                    f.PowerRB1.Checked = True
-                   Assert.Equal({"1", "3.3VDC"}, {Q("vout?"), Q("vset?")})
+                   Assert.Equal({"1", "3.3VDC"}, {Ui.Ask("vout?"), Ui.Ask("vset?")})
                    ' A two-channel model connected next gets its second channel back.
                    Connect()
                    Assert.Equal(2, f.TabControl1.TabPages.Count)

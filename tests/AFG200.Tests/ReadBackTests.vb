@@ -3,12 +3,6 @@
 ''' show the selected channel's settings without sending them.
 ''' </summary>
 Public Class ReadBackTests
-    Private Shared Function Query(ByVal command As String) As Double
-        Dim reply As String = ""
-        AFG.SendQuery(command, reply)
-        Return Val(reply)
-    End Function
-
     <Fact>
     Public Sub ConnectShowsWhatTheInstrumentHolds()
         Ui.Run(Sub()
@@ -35,7 +29,7 @@ Public Class ReadBackTests
                    Assert.Equal("Manual", f.SweepcobSource.Text)
                    Assert.Equal(200D, f.SweepnumStart.Value)
                    ' Reading channel 2's modulation turns none on channel 1.
-                   Assert.Equal(0, Query("sour1:fsk:stat?"))
+                   Assert.Equal(0, Val(Ui.Ask("sour1:fsk:stat?")))
                    f.TabControl1.SelectedIndex = 1
                    Assert.Equal("mVPP", f.Ch2cobAmpl.Text)
                    Assert.Equal(1000D, f.Ch2AmplNum.Value)
@@ -75,8 +69,8 @@ Public Class ReadBackTests
                    f.ModcobType.SelectedIndex = 1
                    f.ModcobShape.SelectedIndex = 1
                    f.ModcobType.SelectedIndex = 0
-                   Assert.Equal(70, Query("sour1:am:dept?"))
-                   Assert.Equal(1, Query("sour1:am:stat?"))
+                   Assert.Equal(70, Val(Ui.Ask("sour1:am:dept?")))
+                   Assert.Equal(1, Val(Ui.Ask("sour1:am:stat?")))
                End Sub)
     End Sub
 
@@ -89,19 +83,19 @@ Public Class ReadBackTests
                    f.ModcobType.SelectedIndex = 1
                    Assert.Equal("Hz", f.ModcobFreq.Text)
                    f.ModnumFreq.Value = 200
-                   Assert.Equal(200, Query("sour1:fm:int:freq?"))
+                   Assert.Equal(200, Val(Ui.Ask("sour1:fm:int:freq?")))
                    f.ModcobDev.SelectedIndex = 3
                    f.ModcobType.SelectedIndex = 2
                    Assert.Equal("Hz", f.ModcobDev.Text)
                    f.ModnumDepth.Value = 300
-                   Assert.Equal(300, Query("sour1:fsk:freq?"))
+                   Assert.Equal(300, Val(Ui.Ask("sour1:fsk:freq?")))
                    f.SweepcobStart.SelectedIndex = 3
                    f.BurstcobDelay.SelectedIndex = 0
                    f.TabControl1.SelectedIndex = 1
                    f.SweepnumStart.Value = 300
                    f.BurstnumDelay.Value = 0.002D
-                   Assert.Equal(300, Query("sour2:freq:start?"))
-                   Assert.Equal(0.002, Query("sour2:burst:trig:del?"))
+                   Assert.Equal(300, Val(Ui.Ask("sour2:freq:start?")))
+                   Assert.Equal(0.002, Val(Ui.Ask("sour2:burst:trig:del?")))
                End Sub)
     End Sub
 End Class

@@ -81,6 +81,21 @@ Friend Module Ui
         Return IsConnect
     End Function
 
+    ''' <summary>What the instrument answers to a query, through the program's own port.</summary>
+    Public Function Ask(ByVal query As String) As String
+        Dim reply As String = ""
+        AFG.SendQuery(query, reply)
+        Return reply.Trim
+    End Function
+
+    ''' <summary>A mouse click as the control gets it from the window system: Click, then MouseClick.</summary>
+    Public Sub Click(ByVal c As Control)
+        For Each name As String In {"OnClick", "OnMouseClick"}
+            Dim m As Reflection.MethodInfo = c.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            m.Invoke(c, {If(name = "OnClick", EventArgs.Empty, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+        Next
+    End Sub
+
     ''' <summary>Opens the waveform editor as the ARB "Waveform Edit" button does, with its first window.</summary>
     Public Function OpenEditor() As Form1
         App.mdiMain.Show()
