@@ -25,6 +25,11 @@ Partial Public Class mdiMain
         ' 此调用是设计器所必需的。
         InitializeComponent()
         ' 在 InitializeComponent() 调用之后添加任何初始化。
+        ' Mono sizes a ToolStripTextBox to its text alone, so each status box is given a minimum
+        ' width of 50 pixels, as most of them are designed.
+        For Each Item As ToolStripItem In SelectedToolStrip.Items
+            If TypeOf Item Is ToolStripTextBox Then CType(Item, ToolStripTextBox).TextBox.MinimumSize = New Size(50, 0)
+        Next
         XGridlineAuto = True
         YGridlineAuto = True
         XSubGridlineVisible = True
@@ -212,7 +217,7 @@ Partial Public Class mdiMain
                     Else
                         StrLanguage = "波形保存于："
                     End If
-                    MsgBox(StrLanguage & "" & FileName & Chr(34) + ".", MsgBoxStyle.OkOnly, Nothing)
+                    MsgBox(StrLanguage & Chr(34) & FileName & Chr(34) + ".", MsgBoxStyle.OkOnly, Nothing)
                 End If
             End If
         End With
@@ -237,7 +242,7 @@ Partial Public Class mdiMain
     End Sub
 
     Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusBarToolStripMenuItem.Click
-        SelectedToolStrip.Visible = True
+        SelectedToolStrip.Visible = StatusBarToolStripMenuItem.Checked
     End Sub
 
     Private Sub CascadeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CascadeToolStripMenuItem.Click
@@ -557,7 +562,7 @@ Partial Public Class mdiMain
         ActiveForm1.CutWave(True)
     End Sub
 
-    Private Sub UndoToolStripButton_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UndoToolStripButton_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoToolStripButton.EnabledChanged
         If UndoToolStripButton.Enabled <> UndoToolStripMenuItem.Enabled Then
             UndoToolStripMenuItem.Enabled = UndoToolStripButton.Enabled
         End If
@@ -573,7 +578,7 @@ Partial Public Class mdiMain
         End If
     End Sub
 
-    Private Sub RedoToolStripButton_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RedoToolStripButton_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedoToolStripButton.EnabledChanged
         If RedoToolStripButton.Enabled <> RedoToolStripMenuItem.Enabled Then
             RedoToolStripMenuItem.Enabled = RedoToolStripButton.Enabled
         End If
