@@ -40,8 +40,11 @@ Public Class Form1
     Public g As Graphics
     Public ShowSampleRae As Boolean = True
     Public ShowSelectAFG As Boolean = True
-    Public Bipolar_AMI_Last1Level As Double = LoLevel
-    Public Pseudoternary_Last0Level As Double = LoLevel
+    ''' <summary>
+    ''' LoLevel is set only once a waveform is generated, so these start at its value, -DefaultVpp.
+    ''' </summary>
+    Public Bipolar_AMI_Last1Level As Double = -DefaultVpp
+    Public Pseudoternary_Last0Level As Double = -DefaultVpp
 
 
     Private Sub Form1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed

@@ -118,6 +118,9 @@ Public Class dlgWaveformSetting
         Me.cboStopBit.Items.Add("1.5")
         Me.cboStopBit.Items.Add("2")
         Me.cboStopBit.SelectedIndex = 0
+        ' The bit controls above reset the bit counts, so the chosen waveform's counts are applied
+        ' again.
+        cboWaveform_SelectedIndexChanged(cboWaveform, EventArgs.Empty)
 
         If Me.grpDigitalSignal.Visible Then
             TotalDataBits = StartBit + DataBits + ParityBit + StopBit
@@ -1085,7 +1088,6 @@ Public Class dlgWaveformSetting
                 Me.grpDigitalSignal.Visible = True
                 Me.GroupBox1.Visible = False
                 Me.grpRS232.Visible = True
-                ' TotalDataBits for the frame is recomputed in DrawGraphic below.
                 StartBit = 1
                 If Trim(LCase(Me.cboParity.Text)) <> "none" Then
                     ParityBit = 1
@@ -1097,6 +1099,8 @@ Public Class dlgWaveformSetting
                 If Me.nupdnBitPoint.Value * (Val(Me.cboBits.Text) + StopBit + ParityBit) > DefaultPoints Then
                     Me.nupdnBitPoint.Value = Fix(DefaultPoints / (Val(Me.cboBits.Text) + StopBit + ParityBit))
                 End If
+                ' DrawGraphic recomputes this only while the dialog is shown, so the frame is counted here.
+                TotalDataBits = StartBit + DataBits + ParityBit + StopBit
 
             Case "ramp"
                 Me.Label7.Visible = True
@@ -1502,7 +1506,9 @@ Public Class dlgWaveformSetting
         End If
 
     End Sub
-    Private Sub cboBits_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboBits.TextChanged
+    ' Mono raises no TextChanged for a DropDownList, so these three handlers also take the
+    ' selection change.
+    Private Sub cboBits_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboBits.TextChanged, cboBits.SelectedIndexChanged
 
         DataBits = Val(Me.cboBits.Text)
 
@@ -1519,7 +1525,7 @@ Public Class dlgWaveformSetting
         DrawGraphic()
     End Sub
 
-    Private Sub cboParity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboParity.TextChanged
+    Private Sub cboParity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboParity.TextChanged, cboParity.SelectedIndexChanged
 
         ' TotalDataBits follows in DrawGraphic, which recomputes it whenever the digital group is
         ' visible.
@@ -1534,7 +1540,7 @@ Public Class dlgWaveformSetting
         End If
     End Sub
 
-    Private Sub cboStopBit_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboStopBit.TextChanged
+    Private Sub cboStopBit_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboStopBit.TextChanged, cboStopBit.SelectedIndexChanged
         StopBit = Val(Me.cboStopBit.Text)
         If Me.nupdnBitPoint.Value > (DefaultPoints / (Val(Me.cboBits.Text) + StopBit + (ParityBit) + 1)) Then
             ChangeDigitalParameter = False
