@@ -34,9 +34,10 @@ Public Class dlgMath
                 OperResult(i) = -DefaultVpp
             End If
         Next
-        ' The selection is cut first, and the result is then pasted in its place.
+        ' The selection is cut first, and the result is then pasted in its place, at its start.
+        ActiveForm1.InsertPosition = ActiveForm1.SelectStartX
         ActiveForm1.CutWave(False)
-        ActiveForm1.PasteWaveOver(OperResult, False)
+        ActiveForm1.PasteWave(OperResult, False)
         ActiveForm1.SaveToUndo()
         ActiveForm1.RedrawForm(True)
         Me.Close()
