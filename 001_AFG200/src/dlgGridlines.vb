@@ -99,7 +99,6 @@ Public Class dlgGridlines
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         RestoreGridline()
-        SaveToMySetting()
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
