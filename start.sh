@@ -2,5 +2,6 @@
 # Starts AFG200 under Mono with the stand-ins from stubs/ (run ./test.sh once before, to build).
 cd "$(dirname "$0")"
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
-export DISPLAY="${DISPLAY:-:0}"
+export DISPLAY="${DISPLAY:-:0}" MONO_HELP_VIEWER="$PWD/stubs/helpviewer"
+bash stubs/printer.sh
 exec mono 001_AFG200/src/bin/Debug/net48/AFG200.exe "$@"

@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=()
-for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat; do
+for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat cups printer-driver-cups-pdf fp-utils-3.2.2 xchm; do
     dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then
@@ -13,7 +13,9 @@ fi
 mkdir -p stubs/bin
 gcc -shared -fPIC -O2 -o stubs/bin/libwinapi.so stubs/winapi/winapi.c
 gcc -shared -fPIC -O2 -o stubs/bin/libptymodem.so stubs/ptymodem/ptymodem.c -ldl
+(cd 001_AFG200/src/Help && chmcmd Help.hhp >/dev/null)
 dotnet build AFG200.slnx -nologo -v q
+bash stubs/printer.sh
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:97
