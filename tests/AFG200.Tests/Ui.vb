@@ -4,6 +4,8 @@
 ''' </summary>
 Friend Module Ui
     Public Messages As New List(Of String)
+    ''' <summary>The button that answers the message boxes (Yes, No...); None just closes them.</summary>
+    Public Answer As DialogResult
 
     Public Sub Run(ByVal body As Action)
         Dim failure As Exception = Nothing
@@ -25,6 +27,7 @@ Friend Module Ui
             End Sub)
         t.SetApartmentState(Threading.ApartmentState.STA)
         Messages.Clear()
+        Answer = DialogResult.None
         t.Start()
         t.Join()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
@@ -34,7 +37,7 @@ Friend Module Ui
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType.Name = "MessageBoxForm" Then
                 Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                f.Close()
+                If Answer = DialogResult.None Then f.Close() Else f.DialogResult = Answer
             End If
         Next
     End Sub
