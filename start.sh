@@ -3,6 +3,7 @@
 cd "$(dirname "$0")"
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
 export DISPLAY="${DISPLAY:-:0}" MONO_HELP_VIEWER="$PWD/stubs/helpviewer"
+bash stubs/printer.sh
 stubs/instrument/run.sh "${AFG_PORT:-/dev/ttyUSB0}" &
 trap 'kill $! 2>/dev/null' EXIT
 sleep 2

@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 need=()
-for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat groff-base ghostscript xpdf xchm; do
+for p in mono-devel libmono-system-windows-forms4.0-cil xvfb gcc socat groff-base ghostscript xpdf xchm cups printer-driver-cups-pdf fp-utils-3.2.2; do
     dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then
@@ -14,6 +14,7 @@ mkdir -p stubs/bin
 gcc -shared -fPIC -O2 -o stubs/bin/libwinapi.so stubs/winapi/winapi.c
 gcc -shared -fPIC -O2 -o stubs/bin/libptymodem.so stubs/ptymodem/ptymodem.c -ldl
 dotnet build AFG200.slnx -nologo -v q -clp:ErrorsOnly
+bash stubs/printer.sh
 export LD_LIBRARY_PATH="$PWD/stubs/bin" LD_PRELOAD="$PWD/stubs/bin/libptymodem.so" MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:97

@@ -2,19 +2,6 @@
 ''' The main window's Sweep, Burst, ARB, File and Help jobs against the instrument stand-in.
 ''' </summary>
 Public Class MainWindowFileTests
-    ''' <summary>Answers the next file dialog as its user does: types the file name, clicks Save or Open.</summary>
-    Private Shared Sub AnswerFileDialog(ByVal fileName As String)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "DialogForm").ToList()
-                                       timer.Stop()
-                                       f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                                       CType(f.AcceptButton, Button).PerformClick()
-                                   Next
-                               End Sub
-        timer.Start()
-    End Sub
-
     <Fact>
     Public Sub SweepTabSendsItsSettings()
         Ui.Run(Sub()
@@ -147,12 +134,12 @@ Public Class MainWindowFileTests
                    f.TabControl2.SelectedIndex = 2
                    f.SweepbutStatON.PerformClick()
                    f.SweepnumStart.Value = 250
-                   AnswerFileDialog(file)
+                   Ui.AnswerFile(file)
                    f.SaveAsToolStripMenuItem.PerformClick()
                    Assert.Contains("AFG225PC,1,", IO.File.ReadAllText(file))
                    AFG.SendCMD("*RST")
                    f.NewToolStripButton.PerformClick()
-                   AnswerFileDialog(file)
+                   Ui.AnswerFile(file)
                    f.OpenToolStripMenuItem.PerformClick()
                    Assert.Equal({"1", "250", "1", "5"}, {Ui.Ask("sour2:swe:stat?"), Ui.Ask("sour2:freq:start?"), Ui.Ask("sour1:burs:stat?"), Ui.Ask("sour1:burs:ncyc?")})
                    Assert.Equal("ON", f.SweepbutStatON.Text)
@@ -175,7 +162,7 @@ Public Class MainWindowFileTests
         End Using
         Ui.Run(Sub()
                    Assert.True(Ui.Connect())
-                   AnswerFileDialog(file)
+                   Ui.AnswerFile(file)
                    Ui.App.MDIParentForm.OpenToolStripMenuItem.PerformClick()
                    Assert.Equal({"1000", "1000"}, {Ui.Ask("sour1:freq?"), Ui.Ask("sour2:freq?")})
                    Assert.Equal(0, Ui.App.MDIParentForm.TabControl1.SelectedIndex)

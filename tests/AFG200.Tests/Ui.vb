@@ -4,6 +4,8 @@
 ''' </summary>
 Friend Module Ui
     Public Messages As New List(Of String)
+    ''' <summary>The button that answers the message boxes (Yes, No...); None just closes them.</summary>
+    Public Answer As DialogResult
 
     Public Sub Run(ByVal body As Action)
         Dim failure As Exception = Nothing
@@ -25,6 +27,7 @@ Friend Module Ui
             End Sub)
         t.SetApartmentState(Threading.ApartmentState.STA)
         Messages.Clear()
+        Answer = DialogResult.None
         t.Start()
         t.Join()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
@@ -34,7 +37,7 @@ Friend Module Ui
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType.Name = "MessageBoxForm" Then
                 Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                f.Close()
+                If Answer = DialogResult.None Then f.Close() Else f.DialogResult = Answer
             End If
         Next
     End Sub
@@ -94,6 +97,19 @@ Friend Module Ui
             Dim m As Reflection.MethodInfo = c.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             m.Invoke(c, {If(name = "OnClick", EventArgs.Empty, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
         Next
+    End Sub
+
+    ''' <summary>Answers the next file dialog as its user does: types the file name, clicks Save or Open.</summary>
+    Public Sub AnswerFile(ByVal fileName As String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "DialogForm").ToList()
+                                       timer.Stop()
+                                       f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                                       CType(f.AcceptButton, Button).PerformClick()
+                                   Next
+                               End Sub
+        timer.Start()
     End Sub
 
     ''' <summary>Opens the waveform editor as the ARB "Waveform Edit" button does, with its first window.</summary>
