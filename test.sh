@@ -29,7 +29,7 @@ stubs/instrument/run.sh "$AFG_PORT_125" AFG-2125P &
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 sleep 2
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-rc=0
-mono "$runner" tests/AFG200.Tests/bin/Debug/net48/AFG200.Tests.dll -noappdomain -parallel none -xml tests/results.xml "$@" || rc=$?
-python3 -c "import sys,xml.etree.ElementTree as E; a=E.parse('tests/results.xml').getroot().find('assembly'); print(int(a.get('passed')), 'passed,', int(a.get('failed')) + int(a.get('errors')), 'failed')"
-exit $rc
+rm -f tests/results.xml
+# The run is judged by the results it wrote: Mono may still crash while it shuts down after them.
+mono "$runner" tests/AFG200.Tests/bin/Debug/net48/AFG200.Tests.dll -noappdomain -parallel none -xml tests/results.xml "$@" || true
+python3 -c "import sys,xml.etree.ElementTree as E; a=E.parse('tests/results.xml').getroot().find('assembly'); p,f=int(a.get('passed')),int(a.get('failed'))+int(a.get('errors')); print(p,'passed,',f,'failed'); sys.exit(f>0 or p==0)"
