@@ -95,7 +95,11 @@ Module Instrument
         If lf < 0 Then Return False
         pending.RemoveRange(0, lf + 1)
         For Each cmd As String In text.Substring(0, lf).Trim(vbCr, " "c).Split(";"c)
-            If cmd.Trim <> "" Then Execute(cmd.Trim)
+            Try
+                If cmd.Trim <> "" Then Execute(cmd.Trim)
+            Catch ex As Exception
+                ' A malformed command is refused, as the instrument does, and changes nothing.
+            End Try
         Next
         Return True
     End Function
@@ -120,12 +124,13 @@ Module Instrument
             Case "*CLS", "SOUR1", "SOUR2", "SOURCE1", "SOURCE2"
             Case Else
                 Dim key As String = Canonical(header)
+                Dim limit As String = key.Substring(key.IndexOf(":") + 1) & " " & arg.ToUpper
                 If key.EndsWith(":DAT:DAC") Then
                     WriteMemory(cmd, Nothing)
                 ElseIf key.EndsWith(":DAT:REA") Then
                     ReadMemory(key, arg)
-                ElseIf query And arg <> "" Then
-                    Reply(Limits(key.Substring(key.IndexOf(":") + 1) & " " & arg.ToUpper))
+                ElseIf query And Limits.ContainsKey(limit) Then
+                    Reply(Limits(limit))
                 ElseIf query Then
                     Reply(Answer(If(Settings.ContainsKey(key), Settings(key), "0")))
                 ElseIf arg <> "" Or Not Settings.ContainsKey(key) Then
