@@ -54,7 +54,7 @@ Public Class Form1
         ' Each activation rebuilds the canvas at the current client size and records this window
         ' in ActiveForm1.
         MP = New MyCanvas1(Me.ClientSize.Width, Me.ClientSize.Height, Me.BackColor)
-        DrawGraphic()
+        RedrawForm()
         If CopyPts Is Nothing Then mdiMain.PastToolStripButton.Enabled = False
         mdiMain.ActiveFormToolStripLabel.Text = mdiMain.ActiveMdiChild.Text
         mdiMain.RedoToolStripButton.Enabled = (Me.RedoItems <> 0)

@@ -61,7 +61,7 @@ Public Class dlgSampleRate
         End If
 
         ' For AFG-3000 models (selectvalue 0) a stored length of 4096 or less is raised to 4096.
-        If My.Settings.StartupHLength <= 4096 And dlgSelectAFG.selectvalue = 0 Then
+        If My.Settings.StartupHLength <= 4096 And afgselectvalue.selectvalue = 0 Then
             My.Settings.StartupHLength = 4096
         End If
 

@@ -176,7 +176,7 @@ Public Class dlgWaveformSetting
         Dim OwnerName As String = LCase(Owner.Name)
         Select Case OwnerName
             Case LCase("Form1"), LCase("MDIMain")
-                If ActiveForm1 Is Nothing Then Call MDIMain.ShowNewActiveForm(False)
+                If MDIMain.ActiveMdiChild Is Nothing Then Call MDIMain.ShowNewActiveForm(False)
                 ' If no active waveform exists, one is created first. The samples are written
                 ' before SaveToUndo and the redraw.
                 ActiveForm1.FillPointToWaveArray(Pts)

@@ -90,7 +90,7 @@ Partial Public Class mdiMain
         ' ends in the same out-of-memory message.
         Try
             OpenFileDialog.InitialDirectory = FileFolder
-            OpenFileDialog.Filter = "Curve File (*.CSV)|*.CSV"
+            OpenFileDialog.Filter = "Curve File (*.csv)|*.csv"
             If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 FileName = OpenFileDialog.FileName
                 ' The chosen folder is remembered so the next open or save dialog starts there.
@@ -102,8 +102,6 @@ Partial Public Class mdiMain
                         StrLanguage = "开启一个新窗口？"
                     End If
                     If MsgBox(StrLanguage, MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
-                        Dim ChildForm As New Form1
-                        ChildForm.MdiParent = Me
                         ' SRate, WaveLength and WaveStart are used as they stand once ReadArbFile
                         ' returns True. SampRateMax is scaled by 10^6 before the comparison, so
                         ' SampRateMax = 1 allows SRate up to 1,000,000.
@@ -116,6 +114,8 @@ Partial Public Class mdiMain
                             MsgBox(StrLanguage, MsgBoxStyle.OkOnly, Nothing)
                             Exit Sub
                         End If
+                        Dim ChildForm As New Form1
+                        ChildForm.MdiParent = Me
                         ' The counter only advances once the file passes the limits above.
                         m_ChildFormNumber += 1
                         ChildForm.Text = "Wave Form " & m_ChildFormNumber

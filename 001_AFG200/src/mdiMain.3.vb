@@ -48,9 +48,9 @@ Partial Public Class mdiMain
     Private Sub SelectAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllToolStripMenuItem.Click
         If ActiveMdiChild Is Nothing Then Return
         ActiveForm1.SelectStartX = 0
-        ActiveForm1.SelectStartY = DefaultVpp
-        ActiveForm1.SelectEndX = DefaultPoints
-        ActiveForm1.SelectEndY = -DefaultVpp
+        ActiveForm1.SelectStartY = -DefaultVpp
+        ActiveForm1.SelectEndX = ActiveForm1.EndPosition
+        ActiveForm1.SelectEndY = DefaultVpp
         ActiveForm1.RedrawForm(True)
     End Sub
 

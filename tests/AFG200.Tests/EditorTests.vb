@@ -569,4 +569,84 @@ Public Class EditorTests
         Dim chm As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(mdiMain).Assembly.Location), "Help.chm")
         Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(chm), 0, 4))
     End Sub
+
+    <Fact>
+    Public Sub SelectAllTakesTheWaveThatSaveWritesAndOpenLists()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg12-all.csv")
+        Try
+            Ui.Run(Sub()
+                       Dim w As Form1 = Editor()
+                       Dim m As mdiMain = Ui.App.mdiMain
+                       Fill(w, Ramp(450))
+                       m.SelectAllToolStripMenuItem.PerformClick()
+                       Assert.Equal({0.0, 449, -511, 511}, {w.SelectStartX, w.SelectEndX, w.SelectStartY, w.SelectEndY})
+                       Ui.AnswerFile(file)
+                       m.SaveAsToolStripMenuItem.PerformClick()
+                       Assert.Equal("Length:,450,", IO.File.ReadAllLines(file)(1))
+                       Dim listed As New List(Of String)
+                       Answer("DialogForm", Sub(f)
+                                                Ui.Pump()
+                                                For Each v As ListView In f.Controls.OfType(Of ListView)()
+                                                    listed.AddRange(v.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                                Next
+                                                CType(f.CancelButton, Button).PerformClick()
+                                            End Sub)
+                       m.OpenToolStripMenuItem.PerformClick()
+                       Assert.Contains("afg12-all.csv", listed)
+                   End Sub)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AWaveformAfterCloseAllGoesToANewWindow()
+        Ui.Run(Sub()
+                   Editor()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   m.CloseAllToolStripMenuItem.PerformClick()
+                   Generate(m.SineToolStripMenuItem, Sub(d) d.nupdnPoint.Value = 100)
+                   Assert.Same(ActiveForm1, m.MdiChildren.Single())
+                   Assert.Equal(99, ActiveForm1.EndPosition)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewProposesTheRememberedLengthAndSwitchingWindowsShowsTheirOwn()
+        Ui.Run(Sub()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   m.Show()
+                   Ui.Pump()
+                   Ui.App.dlgSampleRate.nupdnHLength.Value = 1000
+                   Ui.App.dlgSampleRate.OK_Button.PerformClick()
+                   Dim first As Form1 = ActiveForm1
+                   m.NewToolStripMenuItem.PerformClick()
+                   Ui.Pump()
+                   Assert.Equal(1000D, Ui.App.dlgSampleRate.nupdnHLength.Value)
+                   Ui.App.dlgSampleRate.nupdnHLength.Value = 2000
+                   Ui.App.dlgSampleRate.OK_Button.PerformClick()
+                   first.Activate()
+                   Ui.Pump()
+                   Assert.Same(first, ActiveForm1)
+                   Assert.Equal("1,000", m.SelectedXLengthToolStripTextBox.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AFileRefusedAsTooLongLeavesNoWindowBehind()
+        Dim tooLong As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg12-long.csv")
+        IO.File.WriteAllLines(tooLong, {"Start:,0,", "Length:,5000,", "Sample Rate:,1000,", "1,"})
+        Try
+            Ui.Run(Sub()
+                       Dim w As Form1 = Editor()
+                       Ui.Answer = DialogResult.Yes
+                       Ui.AnswerFile(tooLong)
+                       Ui.App.mdiMain.OpenToolStripMenuItem.PerformClick()
+                       Ui.Pump()
+                       Assert.Same(w, Ui.App.mdiMain.MdiChildren.Single())
+                   End Sub)
+        Finally
+            IO.File.Delete(tooLong)
+        End Try
+    End Sub
 End Class
