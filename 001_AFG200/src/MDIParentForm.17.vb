@@ -271,6 +271,14 @@ Partial Public Class MDIParentForm
                     ' IsSendOK is restored before the previews are redrawn. The reset only runs
                     ' while the device is connected and no other update is in progress.
                     IsSendOK = True
+                    ' The load set the unit combos while sending was off, so their factors are
+                    ' brought in line here; the width units are the seconds the load picks.
+                    Ch1cobFreq_SelectedIndexChanged(sender, e)
+                    Ch1cobAmpl_SelectedIndexChanged(sender, e)
+                    Ch2cobFreq_SelectedIndexChanged(sender, e)
+                    Ch2cobAmpl_SelectedIndexChanged(sender, e)
+                    WidthUnit1 = 1
+                    WidthUnit2 = 1
                     ' The load put the window back on the channel 1 tab while sending was off, so
                     ' the tab's own handler is run here to take up channel 1's command prefix.
                     TabControl1_SelectedIndexChanged(sender, e)

@@ -63,7 +63,6 @@ Partial Public Class MDIParentForm
                         Ch2cobLoad.SelectedIndex = Ch1cobLoad.SelectedIndex
                         CH2cobWaveform.SelectedIndex = CH1cobWaveform.SelectedIndex
                         Ch2DCNum.Value = Ch1DCNum.Value
-                        ch2DutySymmNum.Value = ch1DutySymmNum.Value
                         Ch2PhaseNum.Value = Ch1PhaseNum.Value
 
                         ' This enables the controls for the copied waveform. ARB (index 5) was
@@ -80,6 +79,7 @@ Partial Public Class MDIParentForm
                             Case 4
                                 AbleNoise2()
                         End Select
+                        ch2DutySymmNum.Value = ch1DutySymmNum.Value
                     Else
                         TrackCh2()
                         TrackMod2()
@@ -95,7 +95,6 @@ Partial Public Class MDIParentForm
                         Ch1cobLoad.SelectedIndex = Ch2cobLoad.SelectedIndex
                         CH1cobWaveform.SelectedIndex = CH2cobWaveform.SelectedIndex
                         Ch1DCNum.Value = Ch2DCNum.Value
-                        ch1DutySymmNum.Value = ch2DutySymmNum.Value
                         Ch1PhaseNum.Value = Ch2PhaseNum.Value
                         Select Case CH1cobWaveform.SelectedIndex
                             Case 0
@@ -109,6 +108,7 @@ Partial Public Class MDIParentForm
                             Case 4
                                 AbleNoise1()
                         End Select
+                        ch1DutySymmNum.Value = ch2DutySymmNum.Value
                     End If
 
                     Ch1PhaseNum.Enabled = False
@@ -448,7 +448,7 @@ Partial Public Class MDIParentForm
             If IsSendOK Then
                 IsSendOK = False
                 ' Checked holds the state before this click. Sync off disables both sync source
-                ' buttons, and sync on enables them again.
+                ' buttons, and sync on enables them again on a two-channel model.
                 If SYNCONOFF.Checked Then
                     OutputbutSYNCCH1.Enabled = False
                     OutputbutSYNCCH2.Enabled = False
@@ -468,8 +468,8 @@ Partial Public Class MDIParentForm
                     End If
                     SYNCONOFF.Checked = False
                 Else
-                    OutputbutSYNCCH1.Enabled = True
-                    OutputbutSYNCCH2.Enabled = True
+                    OutputbutSYNCCH1.Enabled = DrawPic2
+                    OutputbutSYNCCH2.Enabled = DrawPic2
 
                     AFG.SendCMD("output:sync on")
                     ChannelOne.OutputSYNC = "ON"

@@ -427,14 +427,14 @@ Partial Public Class MDIParentForm
                 ' Duty and Symm are form fields. They are assigned from the channel before
                 ' FunctionGen runs, so they hold this channel's values during that call.
                 Duty = ChannelOne.SquDuty
-                Symm = ChannelOne.RampSYMM
+                Symm = ChannelOne.RampSYMM * 0.9
                 FunctionGen(CH1cobWaveform.Text)
                 BackBrush = New SolidBrush(Color.Yellow)
                 Pen.Color = Color.Yellow
                 MP.MyGraphic.DrawString("CH1", PTSFont, BackBrush, MP.CXtoPix(MinXValue - MaxXValue / 10), MP.CYtoPix(MinYValue + MaxYValue / 20))
             Else
                 Duty = ChannelTwo.SquDuty
-                Symm = ChannelTwo.RampSYMM
+                Symm = ChannelTwo.RampSYMM * 0.9
                 FunctionGen(CH2cobWaveform.Text)
                 BackBrush = New SolidBrush(Color.YellowGreen)
                 Pen.Color = Color.YellowGreen

@@ -163,4 +163,97 @@ Public Class MainWindowTests
                    Assert.False(f.GroupBox2.Visible)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub PresetSendsTypedValuesInTheUnitsItShows()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.PulseToolStripButton.PerformClick()
+                   f.CH1cobWidth.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = 1
+                   f.PulseToolStripButton.PerformClick()
+                   f.CH2cobWidth.SelectedIndex = 1
+                   f.Ch1cobFreq.SelectedIndex = 3
+                   f.Ch1cobAmpl.SelectedIndex = 0
+                   f.Ch2cobFreq.SelectedIndex = 3
+                   f.Ch2cobAmpl.SelectedIndex = 0
+                   f.NewToolStripMenuItem.PerformClick()
+                   f.Ch1AmplNum.Value = 2
+                   f.Ch1FreqNum.Value = 500
+                   f.Ch2AmplNum.Value = 3
+                   f.Ch2FreqNum.Value = 700
+                   f.PulseToolStripButton.PerformClick()
+                   Assert.Equal(0.00005D, f.ch1DutySymmNum.Value)
+                   f.ch1DutySymmNum.Value = 0.001D
+                   f.TabControl1.SelectedIndex = 1
+                   f.PulseToolStripButton.PerformClick()
+                   f.ch2DutySymmNum.Value = 0.0002D
+                   Assert.Equal({2.0, 500.0, 0.001, 3.0, 700.0, 0.0002}, {"sour1:amp?", "sour1:freq?", "sour1:pulse:width?", "sour2:amp?", "sour2:freq?", "sour2:pulse:width?"}.Select(Function(q) Val(Ui.Ask(q))))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TrackingCopiesARampSymmetryOntoASquareChannel()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.RampToolStripButton.PerformClick()
+                   f.ch1DutySymmNum.Value = 100
+                   f.TabControl1.SelectedIndex = 1
+                   f.SquareToolStripButton.PerformClick()
+                   f.TabControl1.SelectedIndex = 0
+                   Ui.Click(f.CplRbTrack)
+                   Assert.True(f.CplRbTrack.Checked)
+                   Assert.Equal(100D, f.ch2DutySymmNum.Value)
+                   ' The mirror case: channel 2's ramp tracked from its own tab onto a square channel 1.
+                   Ui.Click(f.CplRbTrack)
+                   f.SquareToolStripButton.PerformClick()
+                   f.TabControl1.SelectedIndex = 1
+                   Ui.Click(f.CplRbTrack)
+                   Assert.True(f.CplRbTrack.Checked)
+                   Assert.Equal(100D, f.ch1DutySymmNum.Value)
+                   Ui.Pump()
+                   Assert.Empty(Ui.Messages.Where(Function(m) m.Contains("Exception")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OneChannelModelKeepsTheSyncSourceButtonsOff()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect(Ui.Port125)
+                   Ui.Click(f.SYNCONOFF)
+                   f.OutputbutSYNCCH2.PerformClick()
+                   Assert.Equal({"1", "CH1"}, {Ui.Ask("outp:sync?"), Ui.Ask("outp:sync:sour?")})
+                   Assert.False(f.OutputbutSYNCCH1.Enabled Or f.OutputbutSYNCCH2.Enabled)
+                   Ui.Click(f.SYNCONOFF)
+               End Sub)
+    End Sub
+
+    ''' <summary>The lowest row of a preview picture, as it paints, that the trace's colour reaches.</summary>
+    Private Shared Function Bottom(ByVal pic As PictureBox, ByVal colour As Color) As Integer
+        Dim shot As New Bitmap(pic.Width, pic.Height)
+        pic.DrawToBitmap(shot, New Rectangle(0, 0, shot.Width, shot.Height))
+        For y As Integer = shot.Height - 1 To 0 Step -1
+            For x As Integer = 0 To shot.Width - 1
+                If shot.GetPixel(x, y).ToArgb = colour.ToArgb Then Return y
+            Next
+        Next
+        Return -1
+    End Function
+
+    <Fact>
+    Public Sub RampPreviewAtSymmetry100FallsAsLowAsTheSquare()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   For Each ch As Integer In {0, 1}
+                       Dim pic As PictureBox = If(ch = 0, f.Pic1, f.Pic2)
+                       Dim colour As Color = If(ch = 0, Color.Yellow, Color.YellowGreen)
+                       f.TabControl1.SelectedIndex = ch
+                       f.SquareToolStripButton.PerformClick()
+                       Dim low As Integer = Bottom(pic, colour)
+                       f.RampToolStripButton.PerformClick()
+                       If ch = 0 Then f.ch1DutySymmNum.Value = 100 Else f.ch2DutySymmNum.Value = 100
+                       Assert.InRange(Bottom(pic, colour), low - 1, low + 1)
+                   Next
+               End Sub)
+    End Sub
 End Class
