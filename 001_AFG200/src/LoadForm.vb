@@ -55,7 +55,7 @@ Public Class LoadForm
         AFG.delay(200)
         AFG.SendCMD("output1:load " + Strs(6))
         ChannelOne.OUTPutLoad = Strs(6)
-        MDIParentForm.Ch1cobLoad.Text = ChannelOne.OUTPutLoad
+        MDIParentForm.Ch1cobLoad.SelectedIndex = IIf(ChannelOne.OUTPutLoad = "DEF", 0, 1)
 
         AFG.delay(200)
         AFG.SendCMD("output1 " + Strs(7))
@@ -92,6 +92,7 @@ Public Class LoadForm
         AFG.delay(200)
         AFG.SendCMD("sour1:func " + Strs(8))
         ChannelOne.Waveform = Strs(8)
+        MDIParentForm.CH1cobWaveform.Text = ChannelOne.Waveform
 
         AFG.delay(200)
         ' A waveform name not listed here matches no case, so the func command has gone out but no
@@ -322,7 +323,7 @@ Public Class LoadForm
         AFG.delay(200)
         AFG.SendCMD("output2:load " + Strs(49))
         ChannelTwo.OUTPutLoad = Strs(49)
-        MDIParentForm.Ch2cobLoad.Text = ChannelTwo.OUTPutLoad
+        MDIParentForm.Ch2cobLoad.SelectedIndex = IIf(ChannelTwo.OUTPutLoad = "DEF", 0, 1)
 
         AFG.delay(200)
         AFG.SendCMD("output2 " + Strs(50))
@@ -355,6 +356,7 @@ Public Class LoadForm
         AFG.delay(200)
         AFG.SendCMD("sour2:func " + Strs(51))
         ChannelTwo.Waveform = Strs(51)
+        MDIParentForm.CH2cobWaveform.Text = ChannelTwo.Waveform
 
         AFG.delay(200)
         ' Sync source and coupling apply to the whole instrument. They are stored on ChannelOne
@@ -803,7 +805,7 @@ Public Class LoadForm
         Mod2.ModPM.PmFreq = Val(Strs(67))
     End Function
     Public Function LoadSUM1(ByVal Strs() As String) As Boolean
-        AFG.SendCMD("source1:summ:int:func " + Strs(25))
+        AFG.SendCMD("source1:sum:int:func " + Strs(25))
         AFG.delay(200)
         AFG.SendCMD("sour1:sum:ampl " + Strs(26))
         AFG.delay(200)
@@ -814,7 +816,7 @@ Public Class LoadForm
         Mod1.ModSUM.SumFreq = Val(Strs(27))
     End Function
     Public Function LoadSUM2(ByVal Strs() As String) As Boolean
-        AFG.SendCMD("source2:summ:int:func " + Strs(68))
+        AFG.SendCMD("source2:sum:int:func " + Strs(68))
         AFG.delay(200)
         AFG.SendCMD("sour2:sum:ampl " + Strs(69))
         AFG.delay(200)

@@ -150,6 +150,8 @@ Module Instrument
         Dim nodes As New List(Of String)
         For Each node As String In header.TrimStart(":"c).Split(":"c)
             Dim word As String = node.TrimEnd("0123456789".ToCharArray)
+            ' SUM has no long form, so a longer node (SUMM) is a header the instrument refuses.
+            If word.Length > 3 And word.StartsWith("SUM") Then Throw New ArgumentException("unknown header " & header)
             nodes.Add(Left(word, 3) & node.Substring(word.Length))
         Next
         If nodes(0) = "SOU" Then nodes(0) = "SOU1"

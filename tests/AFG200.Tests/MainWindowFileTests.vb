@@ -203,4 +203,31 @@ Public Class MainWindowFileTests
         Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(MDIParentForm).Assembly.Location), "Help.pdf")))
         IO.Directory.Delete(dir, True)
     End Sub
+
+    <Fact>
+    Public Sub OpenShowsTheSavedWaveformsAndLoadAndReplaysTheSumShape()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath, "afg-panels-" & Guid.NewGuid.ToString("N") & ".BIN")
+        Ui.Run(Sub()
+                   Assert.True(Ui.Connect())
+                   Dim f As MDIParentForm = Ui.App.MDIParentForm
+                   f.CH1cobWaveform.SelectedIndex = 1
+                   f.Ch1cobLoad.SelectedIndex = 1
+                   f.TabControl2.SelectedIndex = 1
+                   f.ModbutstatON.PerformClick()
+                   f.ModcobType.SelectedIndex = 4
+                   f.ModcobShape.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = 1
+                   f.CH2cobWaveform.SelectedIndex = 2
+                   Ui.AnswerFile(file)
+                   f.SaveAsToolStripMenuItem.PerformClick()
+                   AFG.SendCMD("*RST")
+                   f.NewToolStripButton.PerformClick()
+                   Ui.AnswerFile(file)
+                   f.OpenToolStripMenuItem.PerformClick()
+                   Assert.Equal({"Square", "High Z", "Ramp"}, {f.CH1cobWaveform.Text, f.Ch1cobLoad.Text, f.CH2cobWaveform.Text})
+                   Assert.Equal("SQU", Ui.Ask("sour1:sum:int:func?"))
+                   Assert.Empty(Ui.Messages.Where(Function(m) m <> "Need to be connected to the AFG"))
+               End Sub)
+        IO.File.Delete(file)
+    End Sub
 End Class
