@@ -29,6 +29,8 @@ Partial Public Class MDIParentForm
                             ' differ only in the sour1/sour2 prefix and in Burst1/Burst2.
                             AFG.SendCMD("sour1:burst:trig:sour IMM")
                             Burst1.Source = "IMM"
+                            If Burst1.Infinite <> "" Then AFG.SendCMD("sour1:burst:ncyc " & BurstnumCycle.Value.ToString(cultureFormat))
+                            Burst1.Infinite = ""
                             BurstnumPeriod.Enabled = True
                             BurstcobPeriod.Enabled = True
                             BurstnumDelay.Enabled = True
@@ -39,8 +41,10 @@ Partial Public Class MDIParentForm
                             ' The unit box is fixed to index 2 (seconds) before the number is
                             ' written, so the read-back period is always shown in seconds,
                             ' whatever the user had picked. The box's own handler does not run
-                            ' while sending is off, so its factor is set here with it.
+                            ' while sending is off, so its decimal places and factor are set here
+                            ' with it.
                             BurstcobPeriod.SelectedIndex = 2
+                            BurstnumPeriod.DecimalPlaces = 6
                             burPerUnit = 1
                             ' Val yields 0 when the reply has no leading number, so a failed query
                             ' shows 0 instead of throwing.
@@ -50,6 +54,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour1:burst:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            BurstnumDelay.DecimalPlaces = 9
                             burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst1.Delay = Val(del)
@@ -57,6 +62,8 @@ Partial Public Class MDIParentForm
                         Else
                             AFG.SendCMD("sour2:burst:trig:sour IMM")
                             Burst2.Source = "IMM"
+                            If Burst2.Infinite <> "" Then AFG.SendCMD("sour2:burst:ncyc " & BurstnumCycle.Value.ToString(cultureFormat))
+                            Burst2.Infinite = ""
                             BurstnumPeriod.Enabled = True
                             BurstcobPeriod.Enabled = True
                             BurstnumDelay.Enabled = True
@@ -64,12 +71,14 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burst:int:per?", per)
                             BurstcobPeriod.SelectedIndex = 2
+                            BurstnumPeriod.DecimalPlaces = 6
                             burPerUnit = 1
                             BurstnumPeriod.Value = Val(per)
                             Burst2.Period = Val(per)
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burst:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            BurstnumDelay.DecimalPlaces = 9
                             burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst2.Delay = Val(del)
@@ -83,6 +92,8 @@ Partial Public Class MDIParentForm
                             ' is read back and the trigger button is shown.
                             AFG.SendCMD("sour1:burst:trig:sour man")
                             Burst1.Source = "MAN"
+                            If Burst1.Infinite <> "" Then AFG.SendCMD("sour1:burst:ncyc " & BurstnumCycle.Value.ToString(cultureFormat))
+                            Burst1.Infinite = ""
                             BurstnumPeriod.Enabled = False
                             BurstcobPeriod.Enabled = False
                             BurstnumDelay.Enabled = True
@@ -90,6 +101,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour1:burs:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            BurstnumDelay.DecimalPlaces = 9
                             burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst1.Delay = Val(del)
@@ -97,6 +109,8 @@ Partial Public Class MDIParentForm
                         Else
                             AFG.SendCMD("sour2:burst:trig:sour man")
                             Burst2.Source = "MAN"
+                            If Burst2.Infinite <> "" Then AFG.SendCMD("sour2:burst:ncyc " & BurstnumCycle.Value.ToString(cultureFormat))
+                            Burst2.Infinite = ""
                             BurstnumPeriod.Enabled = False
                             BurstcobPeriod.Enabled = False
                             BurstnumDelay.Enabled = True
@@ -104,6 +118,7 @@ Partial Public Class MDIParentForm
                             AFG.Delay(100)
                             AFG.SendQuery("sour2:burs:trig:del?", del)
                             BurstcobDelay.SelectedIndex = 3
+                            BurstnumDelay.DecimalPlaces = 9
                             burDelUnit = 1
                             BurstnumDelay.Value = Val(del)
                             Burst2.Delay = Val(del)

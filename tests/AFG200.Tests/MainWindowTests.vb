@@ -163,4 +163,28 @@ Public Class MainWindowTests
                    Assert.False(f.GroupBox2.Visible)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub BurstSourceAfterInfiniteSendsTheShownCyclesAndShowsSecondsWithTheirDecimals()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.TabControl2.SelectedIndex = 3
+                   f.BurstbutStatON.PerformClick()
+                   f.BurstnumCycle.Value = 5
+                   f.BurstcobPeriod.SelectedIndex = 1
+                   f.BurstnumPeriod.Value = 2.5D
+                   f.BurstcobDelay.SelectedIndex = 1
+                   f.BurstnumDelay.Value = 150
+                   For Each source As Integer In {1, 0}
+                       f.BurstcobSource.SelectedIndex = 2
+                       f.BurstcobSource.SelectedIndex = source
+                       Assert.Equal("5", Ui.Ask("sour1:burs:ncyc?"))
+                   Next
+                   Assert.Equal({"0.002500", "0.000150000"}, {f.BurstnumPeriod.Text, f.BurstnumDelay.Text})
+                   f.TabControl1.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = 0
+                   Assert.Equal("IMM", f.BurstcobSource.Text)
+                   Assert.Empty(Ui.Messages.Where(Function(m) m.Contains("Exception")))
+               End Sub)
+    End Sub
 End Class
