@@ -216,11 +216,10 @@ Partial Public Class MDIParentForm
         End If
 
         SweepcobSource.Text = Sweep1.Source
-        ' The trigger button is only ever shown here, never hidden. With any other source its
-        ' visibility stays as it was.
+        ' The trigger button shows only for this channel's manual source.
+        SweepbutTrigger.Visible = (Sweep1.Source = "MAN")
         If Sweep1.Source = "MAN" Then
             SweepcobSource.SelectedIndex = 1
-            SweepbutTrigger.Visible = True
         End If
         SweepcobType.Text = Sweep1.Type
         SweepcobStart.SelectedIndex = 2
@@ -261,9 +260,9 @@ Partial Public Class MDIParentForm
 
         SweepcobSource.Text = Sweep2.Source
 
+        SweepbutTrigger.Visible = (Sweep2.Source = "MAN")
         If Sweep2.Source = "MAN" Then
             SweepcobSource.SelectedIndex = 1
-            SweepbutTrigger.Visible = True
         End If
         SweepcobType.Text = Sweep2.Type
         SweepcobStart.SelectedIndex = 2
@@ -305,9 +304,7 @@ Partial Public Class MDIParentForm
         End If
 
         BurstcobSource.Text = Burst1.Source
-        If Burst1.Source = "MAN" Then
-            BurstbutTrigger.Visible = True
-        End If
+        BurstbutTrigger.Visible = (Burst1.Source = "MAN")
         ' The trigger-out check box is ticked only for "MARK". Any other TRIGoutON clears it.
         If Burst1.TRIGoutON = "MARK" Then
             BurstrbTrigOUT.Checked = True
@@ -347,9 +344,7 @@ Partial Public Class MDIParentForm
         End If
 
         BurstcobSource.Text = Burst2.Source
-        If Burst2.Source = "MAN" Then
-            BurstbutTrigger.Visible = True
-        End If
+        BurstbutTrigger.Visible = (Burst2.Source = "MAN")
         If Burst2.TRIGoutON = "MARK" Then
             BurstrbTrigOUT.Checked = True
         Else

@@ -187,4 +187,23 @@ Public Class MainWindowTests
                    Assert.Empty(Ui.Messages.Where(Function(m) m.Contains("Exception")))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TriggerButtonsShowOnlyForTheShownChannelsManualSource()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.TabControl2.SelectedIndex = 2
+                   f.SweepbutStatON.PerformClick()
+                   f.SweepcobSource.SelectedIndex = 1
+                   f.TabControl2.SelectedIndex = 3
+                   f.BurstbutStatON.PerformClick()
+                   f.BurstcobSource.SelectedIndex = 1
+                   ' Channel 2 is on IMM for both.
+                   f.TabControl1.SelectedIndex = 1
+                   f.TabControl2.SelectedIndex = 2
+                   Assert.False(f.SweepbutTrigger.Visible)
+                   f.TabControl2.SelectedIndex = 3
+                   Assert.False(f.BurstbutTrigger.Visible)
+               End Sub)
+    End Sub
 End Class
