@@ -273,6 +273,8 @@ Public Class dlgMath
         dlgWaveformSetting.cboWaveform.SelectedIndex = 0
         ' The standard waveform is preset to the same number of samples as Oper1.
         dlgWaveformSetting.nupdnPoint.Value = UBound(Oper1) + 1
+        ' Cleared so that a repaint while the dialog closes keeps the new Oper2.
+        Oper2Temp = Nothing
         dlgWaveformSetting.ShowDialog(Me)
         ' Oper2Temp holds the source as it stands when the dialog closes. Any resampling starts
         ' from it.

@@ -569,4 +569,27 @@ Public Class EditorTests
         Dim chm As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(mdiMain).Assembly.Location), "Help.chm")
         Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(chm), 0, 4))
     End Sub
+
+    Private Shared Function Sine(ByVal n As Integer, ByVal amplitude As Double, Optional ByVal offset As Double = 0) As Double()
+        Return Enumerable.Range(0, n).Select(Function(i) offset + amplitude * Math.Sin(2 * Math.PI * i / n)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ASecondStandardOperandIsTheOneUsed()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   Dim Dc = Function(level As Integer) Sub(d As dlgMath) Generate(d.btnFromStd, Sub(s)
+                                                                                                     s.cboWaveform.SelectedIndex = 10
+                                                                                                     s.nupdnLevelLo.Value = level
+                                                                                                 End Sub)
+                   Fill(w, Sine(100, 200))
+                   SelectRange(w, 10, 29)
+                   Calculate(m.AddToolStripMenuItem, Dc(100))
+                   SelectRange(w, 40, 59)
+                   Calculate(m.MultiplyToolStripMenuItem, Dc(2))
+                   Assert.Equal(Sine(100, 200, 100).Skip(10).Take(20).Select(Function(p) Math.Round(p)), Pts(w, 10, 20))
+                   Assert.Equal(Sine(100, 400).Skip(40).Take(20).Select(Function(p) Math.Round(p)), Pts(w, 40, 20))
+               End Sub)
+    End Sub
 End Class
