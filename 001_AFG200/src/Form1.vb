@@ -1282,7 +1282,7 @@ Public Class Form1
         Dim MinPoint As Double = Me.Pts(0)
         Dim i As Integer
         'Find out the max or little point position
-        For i = 0 To UBound(Pts)
+        For i = 0 To EndPosition
             If Me.Pts(i) > MaxPoint Then
                 MaxPoint = Pts(i)
             ElseIf Pts(i) < MinPoint Then

@@ -592,4 +592,14 @@ Public Class EditorTests
                    Assert.Equal(Sine(100, 400).Skip(40).Take(20).Select(Function(p) Math.Round(p)), Pts(w, 40, 20))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExpandToFitScalesTheWaveNotTheUnusedPoints()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Fill(w, Sine(100, 100, 200))
+                   Ui.App.mdiMain.ExpandToFitToolStripMenuItem.PerformClick()
+                   Assert.Equal({0.0, DefaultVpp, -DefaultVpp}, {Math.Round(w.Pts(0)), Math.Round(w.Pts.Max()), Math.Round(w.Pts.Min())})
+               End Sub)
+    End Sub
 End Class
