@@ -523,8 +523,8 @@ NumberStyles.AllowThousands
         If ret = Windows.Forms.DialogResult.OK Then
             ' Undo is recorded only when the gridline dialog is accepted.
             ActiveForm1.SaveToUndo()
-            ActiveForm1.RedrawForm(True)
         End If
+        ActiveForm1.RedrawForm(True)
     End Sub
 
 End Class

@@ -602,4 +602,24 @@ Public Class EditorTests
                    Assert.Equal({0.0, DefaultVpp, -DefaultVpp}, {Math.Round(w.Pts(0)), Math.Round(w.Pts.Max()), Math.Round(w.Pts.Min())})
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub GridlinesCancelRedrawsTheWindowAsItWas()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Dim Picture = Function()
+                                     Dim s As New IO.MemoryStream
+                                     w.MP.Mybmp.Save(s, Drawing.Imaging.ImageFormat.Png)
+                                     Return Convert.ToBase64String(s.ToArray())
+                                 End Function
+                   Dim before As String = Picture()
+                   Answer("dlgGridlines", Sub(f)
+                                              CType(f, dlgGridlines).chkGridXAuto.Checked = False
+                                              CType(f, dlgGridlines).txtPrimaryX.Text = "50"
+                                              CType(f, dlgGridlines).Cancel_Button.PerformClick()
+                                          End Sub)
+                   Ui.App.mdiMain.GridlinesToolStripMenuItem.PerformClick()
+                   Assert.True(before = Picture(), "the window shows the grid as it was")
+               End Sub)
+    End Sub
 End Class
