@@ -629,6 +629,7 @@ Partial Public Class mdiMain
         ' Printing also requires valid PrinterSettings after the dialog returns OK. "And"
         ' evaluates both sides.
         If Result = System.Windows.Forms.DialogResult.OK And PrintDocument1.PrinterSettings.IsValid Then
+            PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
             PrintDocument1.Print()
         End If
     End Sub

@@ -622,4 +622,32 @@ Public Class EditorTests
                    Assert.True(before = Picture(), "the window shows the grid as it was")
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub PrintAfterPreviewPrintsAPageAndPreviewAfterPrintPrintsNone()
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As String() = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder), {})
+        Dim Printed = Function() If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder).Except(before).ToArray(), {})
+        Ui.Run(Sub()
+                   Editor()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   Dim Preview = Sub()
+                                     Answer("PrintPreviewDialog", Sub(f)
+                                                                      Ui.Pump(1000)
+                                                                      f.Close()
+                                                                  End Sub)
+                                     m.PrintPreviewToolStripMenuItem.PerformClick()
+                                 End Sub
+                   Preview()
+                   Answer("DialogForm", Sub(f) CType(f.AcceptButton, Button).PerformClick())
+                   m.PrintToolStripButton.PerformClick()
+                   For i As Integer = 1 To 300
+                       If Printed().Length > 0 Then Exit For
+                       Ui.Pump(100)
+                   Next
+                   Preview()
+                   Ui.Pump(3000)
+                   Assert.Single(Printed())
+               End Sub)
+    End Sub
 End Class
