@@ -579,10 +579,10 @@ WriteWaveAFG2000: 'if successful connection
 
                     For q = 0 To ThisTimePoints - 1
                         j = StartPoint + q + SectionIndex * SectionLength
-                        ' Fix truncates toward zero. Str writes a leading space for non-negative
-                        ' values and uses "." regardless of culture: 12.7 becomes " 12" and -3.9
-                        ' becomes "-3".
-                        BlockHead = BlockHead & "," & Str(Fix(WaveData(j)))
+                        ' CInt rounds to the nearest integer, as Save and the binary send do. Str
+                        ' writes a leading space for non-negative values: 12.7 becomes " 13" and
+                        ' -3.9 becomes "-4".
+                        BlockHead = BlockHead & "," & Str(CInt(WaveData(j)))
                     Next q
 
                     ' Unlike the binary block in SendWaveTo3000AFG_USB_SingleTime, this sends the

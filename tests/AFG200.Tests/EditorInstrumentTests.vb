@@ -159,4 +159,18 @@ Public Class EditorInstrumentTests
                    Assert.Empty(Ui.Messages)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SendRoundsTheTextValuesAsSaveDoes()
+        Ui.Run(Sub()
+                   Dim f As Form1 = EditorWithWave(20)
+                   For i As Integer = 0 To 19
+                       f.Pts(i) = 400 * Math.Sin(2 * Math.PI * i / 20)
+                   Next
+                   Dim d As frmSendOutProgress = Ui.App.frmSendOutProgress
+                   WhenShown(d, Sub() d.btnSend.PerformClick())
+                   Ui.App.mdiMain.SendOutToolStripMenuItem.PerformClick()
+                   Assert.Equal(f.Pts.Take(20).Select(Function(v) CShort(v)), Memory("SOUR1:", 0, 20))
+               End Sub)
+    End Sub
 End Class
