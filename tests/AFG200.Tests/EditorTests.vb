@@ -649,4 +649,85 @@ Public Class EditorTests
             IO.File.Delete(tooLong)
         End Try
     End Sub
+
+    Private Shared Function Sine(ByVal n As Integer, ByVal amplitude As Double, Optional ByVal offset As Double = 0) As Double()
+        Return Enumerable.Range(0, n).Select(Function(i) offset + amplitude * Math.Sin(2 * Math.PI * i / n)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ASecondStandardOperandIsTheOneUsed()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   Dim Dc = Function(level As Integer) Sub(d As dlgMath) Generate(d.btnFromStd, Sub(s)
+                                                                                                     s.cboWaveform.SelectedIndex = 10
+                                                                                                     s.nupdnLevelLo.Value = level
+                                                                                                 End Sub)
+                   Fill(w, Sine(100, 200))
+                   SelectRange(w, 10, 29)
+                   Calculate(m.AddToolStripMenuItem, Dc(100))
+                   SelectRange(w, 40, 59)
+                   Calculate(m.MultiplyToolStripMenuItem, Dc(2))
+                   Assert.Equal(Sine(100, 200, 100).Skip(10).Take(20).Select(Function(p) Math.Round(p)), Pts(w, 10, 20))
+                   Assert.Equal(Sine(100, 400).Skip(40).Take(20).Select(Function(p) Math.Round(p)), Pts(w, 40, 20))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExpandToFitScalesTheWaveNotTheUnusedPoints()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Fill(w, Sine(100, 100, 200))
+                   Ui.App.mdiMain.ExpandToFitToolStripMenuItem.PerformClick()
+                   Assert.Equal({0.0, DefaultVpp, -DefaultVpp}, {Math.Round(w.Pts(0)), Math.Round(w.Pts.Max()), Math.Round(w.Pts.Min())})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GridlinesCancelRedrawsTheWindowAsItWas()
+        Ui.Run(Sub()
+                   Dim w As Form1 = Editor()
+                   Dim Picture = Function()
+                                     Dim s As New IO.MemoryStream
+                                     w.MP.Mybmp.Save(s, Drawing.Imaging.ImageFormat.Png)
+                                     Return Convert.ToBase64String(s.ToArray())
+                                 End Function
+                   Dim before As String = Picture()
+                   Answer("dlgGridlines", Sub(f)
+                                              CType(f, dlgGridlines).chkGridXAuto.Checked = False
+                                              CType(f, dlgGridlines).txtPrimaryX.Text = "50"
+                                              CType(f, dlgGridlines).Cancel_Button.PerformClick()
+                                          End Sub)
+                   Ui.App.mdiMain.GridlinesToolStripMenuItem.PerformClick()
+                   Assert.True(before = Picture(), "the window shows the grid as it was")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintAfterPreviewPrintsAPageAndPreviewAfterPrintPrintsNone()
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As String() = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder), {})
+        Dim Printed = Function() If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder).Except(before).ToArray(), {})
+        Ui.Run(Sub()
+                   Editor()
+                   Dim m As mdiMain = Ui.App.mdiMain
+                   Dim Preview = Sub()
+                                     Answer("PrintPreviewDialog", Sub(f)
+                                                                      Ui.Pump(1000)
+                                                                      f.Close()
+                                                                  End Sub)
+                                     m.PrintPreviewToolStripMenuItem.PerformClick()
+                                 End Sub
+                   Preview()
+                   Answer("DialogForm", Sub(f) CType(f.AcceptButton, Button).PerformClick())
+                   m.PrintToolStripButton.PerformClick()
+                   For i As Integer = 1 To 300
+                       If Printed().Length > 0 Then Exit For
+                       Ui.Pump(100)
+                   Next
+                   Preview()
+                   Ui.Pump(3000)
+                   Assert.Single(Printed())
+               End Sub)
+    End Sub
 End Class
