@@ -34,6 +34,9 @@ Public Class COM
                     Delay(100)
                     IDNames = GetIDN()
                     Module3.IDNames = IDNames
+                Else
+                    IDNames = GetIDN()
+                    Module3.IDNames = IDNames
                 End If
             Catch ex As Exception
                 ErrorCount += 1
@@ -80,6 +83,8 @@ Public Class COM
                     Me.Open()
                     Delay(200)
                     ' Any reply to *OPC? counts as success, so no identity check is made here.
+                    SendQuery("*OPC?", OutData)
+                Else
                     SendQuery("*OPC?", OutData)
                 End If
             Catch ex As Exception
@@ -224,9 +229,9 @@ Public Class COM
         Dim TimeFlag As Boolean = False
 
         Try
-            ' timeGetTime counts milliseconds, so the default of 1 becomes a limit of 10000 ms.
-            TimeOut_S = TimeOut_S * 10000
-            FirstTime = timeGetTime()
+            ' timeGetTime counts milliseconds, so the default of 1 becomes a limit of 1000 ms.
+            TimeOut_S = TimeOut_S * 1000
+            FirstTime = timeGetTime() And &HFFFFFFFFL
             If SendCMD(Command) Then
 
                 Delay(Delay_mS)
@@ -234,7 +239,7 @@ Public Class COM
                 ' The loop ends at the first carriage return, because a Char parameter keeps only
                 ' the first character of vbCrLf, or once the time limit passes.
                 Do Until (InStr(OutString, EOFChar) > 0 Or TimeFlag)
-                    If (timeGetTime() - FirstTime >= TimeOut_S) Then
+                    If (((timeGetTime() - FirstTime) And &HFFFFFFFFL) >= TimeOut_S) Then
                         TimeFlag = True
                     Else
                         TimeFlag = False
