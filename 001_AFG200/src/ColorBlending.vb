@@ -89,6 +89,7 @@ Module Module1
 
             ' Prepare destination image to draw source into
             Dim graph As Graphics = Graphics.FromImage(destImage)
+            Try
             ' The blended bitmap already holds the combined pixels, so SourceCopy makes it
             ' overwrite the destination instead of being alpha-composited over it a second time.
             graph.CompositingMode = Drawing2D.CompositingMode.SourceCopy
@@ -182,8 +183,10 @@ Module Module1
                 bmpTarget.Dispose()
                 bmpTarget = Nothing
             End If
-            graph.Dispose()
-            graph = Nothing
+            Finally
+                graph.Dispose()
+                graph = Nothing
+            End Try
         End Sub
 
         ''' <summary>
@@ -221,8 +224,8 @@ Module Module1
             Dim bmpSourceData(tPos) As Byte
             ' All blending works on these managed arrays; the bytes are copied back to the locked
             ' memory only after the loop.
-            System.Runtime.InteropServices.Marshal.Copy(pSrc, bmpSourceData, 0, tPos)
-            System.Runtime.InteropServices.Marshal.Copy(pDest, bmpTargetData, 0, dPos)
+            System.Runtime.InteropServices.Marshal.Copy(pSrc, bmpSourceData, 0, tPos + 1)
+            System.Runtime.InteropServices.Marshal.Copy(pDest, bmpTargetData, 0, dPos + 1)
 
             ' Create destination bmp with source bmp bytes using a
             ' delegate function passed as an argument
@@ -236,7 +239,7 @@ Module Module1
             Next
 
             ' Copy new bytes back to destination bmp
-            System.Runtime.InteropServices.Marshal.Copy(bmpTargetData, 0, pDest, dPos)
+            System.Runtime.InteropServices.Marshal.Copy(bmpTargetData, 0, pDest, dPos + 1)
 
             ' Very important, Unlock destination and source bitmaps
             bmpSource.UnlockBits(srclockBdata)
@@ -250,8 +253,7 @@ Module Module1
 
         ''' <summary>
         ''' Same buffer handling as PerChannelProcess, but it passes whole pixels. A failure inside
-        ''' the Try is shown in a message box instead of being thrown, and bmpTarget is returned
-        ''' either way.
+        ''' the Try disposes both bitmap copies and is thrown again to the caller.
         ''' </summary>
         Private Function RGBProcess(ByRef destImg As Image, ByVal destX As Integer, ByVal destY As Integer, ByVal destWidth As Integer, ByVal destHeight As Integer, ByRef srcImg As Image, ByVal srcX As Integer, ByVal srcY As Integer, ByVal RGBProcessFunction As RGBProcessDelegate) As Bitmap
             ' Prepare destination image object "bmpTarget" copy of destImage with 24bppRgb format
@@ -278,8 +280,8 @@ Module Module1
             Dim bmpSourceData(tPos) As Byte
 
             Try
-                System.Runtime.InteropServices.Marshal.Copy(pDest, bmpTargetData, 0, dPos)
-                System.Runtime.InteropServices.Marshal.Copy(pSrc, bmpSourceData, 0, tPos)
+                System.Runtime.InteropServices.Marshal.Copy(pDest, bmpTargetData, 0, dPos + 1)
+                System.Runtime.InteropServices.Marshal.Copy(pSrc, bmpSourceData, 0, tPos + 1)
 
                 ' Create destination bmp with source bmp bytes using a
                 ' delegate function passed as an argument
@@ -298,14 +300,16 @@ Module Module1
                 Next
 
                 ' Copy new bytes back to destination bmp
-                System.Runtime.InteropServices.Marshal.Copy(bmpTargetData, 0, pDest, dPos)
+                System.Runtime.InteropServices.Marshal.Copy(bmpTargetData, 0, pDest, dPos + 1)
 
                 ' Very important, Unlock destination and source bitmaps
                 bmpSource.UnlockBits(srclockBdata)
                 bmpTarget.UnlockBits(destlockBdata)
                 bmpSource.Dispose()
             Catch Exp As Exception
-                MsgBox(Exp)
+                bmpSource.Dispose()
+                bmpTarget.Dispose()
+                Throw
             End Try
             Return bmpTarget
         End Function
@@ -324,21 +328,21 @@ Module Module1
             ' This is an overload for the method that will blend
             ' A part of destImage with its same origin-size part
             ' "as source" to itself
-            BlendImages(destImage, 0, 0, destImage.Width, destImage.Height, CType(Nothing, Image), 0, 0, BlendOp)
+            BlendImages(destImage, 0, 0, destImage.Width, destImage.Height, destImage, 0, 0, BlendOp)
         End Sub
 
         Public Sub BlendImages(ByVal destImage As Image, ByVal destX As Integer, ByVal destY As Integer, ByVal BlendOp As BlendOperation)
             ' This is an overload for the method that will blend
             ' A part of destImage with its same top-left part of destImage
             ' "as source" to itself
-            BlendImages(destImage, destX, destY, destImage.Width - destX, destImage.Height - destY, CType(Nothing, Image), 0, 0, BlendOp)
+            BlendImages(destImage, destX, destY, destImage.Width - destX, destImage.Height - destY, destImage, 0, 0, BlendOp)
         End Sub
 
         Public Sub BlendImages(ByVal destImage As Image, ByVal destX As Integer, ByVal destY As Integer, ByVal destWidth As Integer, ByVal destHeight As Integer, ByVal BlendOp As BlendOperation)
             ' This is an overload for the method that will blend
             ' The part that we have take with the same origin-size as 
             ' "as source" to itself
-            BlendImages(destImage, destX, destY, destWidth, destHeight, CType(Nothing, Image), 0, 0, BlendOp)
+            BlendImages(destImage, destX, destY, destWidth, destHeight, destImage, 0, 0, BlendOp)
         End Sub
 
         ''' <summary>
