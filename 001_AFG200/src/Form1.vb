@@ -474,6 +474,8 @@ Public Class Form1
 
             DestGraphic.DrawImage(MP.Mybmp, 0, 0)
             DestGraphic.DrawImage(bmpBlending, SelStartPix_X, MP.CYtoPix(EditTop))
+            gSelectColor.Dispose() : gBlending.Dispose()
+            bmSelectColor.Dispose() : bmpBlending.Dispose()
         End If
     End Sub
 
@@ -527,6 +529,7 @@ Public Class Form1
 
         End If
 
+        If MP IsNot Nothing Then MP.MyGraphic.Dispose() : MP.Mybmp.Dispose()
         MP = New MyCanvas1(Me.ClientSize.Width, Me.ClientSize.Height, Me.BackColor)
         MP.MyGraphic.Clear(Me.BackColor)
         ' The canvas frame is larger than the edit window, leaving room for axis labels. The
@@ -560,10 +563,12 @@ Public Class Form1
             ' height, rounded to one decimal. That is ten sub-lines per main division. Example: a
             ' width of 10000 gives 100.
             XSubGridlineSpacing = CInt(Math.Abs(EditWidth / 100) * 10) / 10
+            If XSubGridlineSpacing = 0 Then XSubGridlineSpacing = Math.Abs(EditWidth / 100)
         End If
 
         If YGridlineAuto Then
             YSubGridlineSpacing = CInt(Math.Abs(EditHeight / 80) * 10) / 10
+            If YSubGridlineSpacing = 0 Then YSubGridlineSpacing = Math.Abs(EditHeight / 80)
         End If
 
         Dim SubXcount As Double = Math.Abs(EditWidth / XSubGridlineSpacing)
@@ -652,7 +657,7 @@ Public Class Form1
         ' so the trace does not show outside the edit window there.
         MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), 0, CInt(Me.ClientSize.Width), CInt(MP.CYtoPix(EditTop) - 2))
         MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), CInt(MP.CYtoPix(EditTop - EditHeight) + 2), CInt((Me.ClientSize.Width)), CInt(Me.ClientSize.Height) - MP.CYtoPix(EditTop - EditHeight))
-        MP.MyGraphic.FillRectangle(mybrush, CInt(MP.CXtoPix(EditLeft + EditWidth) + 2), CInt(MP.CYtoPix(EditTop)), CInt((Me.ClientSize.Width)) - MP.CXtoPix(EditWidth + EditLeft), MP.CWtoPix(EditHeight))
+        MP.MyGraphic.FillRectangle(mybrush, CInt(MP.CXtoPix(EditLeft + EditWidth) + 2), CInt(MP.CYtoPix(EditTop)), CInt((Me.ClientSize.Width)) - MP.CXtoPix(EditWidth + EditLeft), MP.CHtoPix(EditHeight))
         'Mark the insert position
         If InsertPosition <= UBound(Pts) Then
 
@@ -729,6 +734,8 @@ Public Class Form1
         Else
             MP.MyGraphic.DrawString(MyStr, myFont, Brushes.Black, (MP.Width - stringSize2.Width), CInt(MP.CYtoPix(EditTop - EditHeight) + 2))
         End If
+        myPen.Dispose() : myFont.Dispose()
+        mybrush.Dispose() : mybackBrush.Dispose()
 
     End Sub
 
@@ -763,6 +770,7 @@ Public Class Form1
         mdiMain.CursorVerticalValueToolStripLabel.Text = FormatNumber(Pts(InsertPosition), 0, , , TriState.True)
 
 
+        If g IsNot Nothing Then g.Dispose()
         g = CreateGraphics()
         g.DrawImage(MP.Mybmp, 0, 0)
         If UndoItems > 0 Then
@@ -1223,7 +1231,7 @@ Public Class Form1
             UndoItems = UndoItems - 1
             ' When the slot before the one just restored holds the newest save, the ring has
             ' wrapped all the way round, so further undo is blocked.
-            If ((undotimes - 1) Mod AcceptUndoTimes = Me.LastSaveIndex) Then UndoItems = 0
+            If ((undotimes - 1 + AcceptUndoTimes) Mod AcceptUndoTimes = Me.LastSaveIndex) Then UndoItems = 0
             If RedoItems < AcceptUndoTimes Then RedoItems = RedoItems + 1
         End If
         RedrawForm()
@@ -1292,7 +1300,8 @@ Public Class Form1
         ' Scales the wave so its extremes reach -DefaultVpp and DefaultVpp around their midpoint.
         ' Example: min -100 and max 300 give a middle of 100, and 300 maps to 200 * 2 * DefaultVpp
         ' / 400 = DefaultVpp.
-        Dim Times As Double = DefaultVpp * 2 / (MaxPoint - MinPoint) 'Calculate the times
+        Dim Times As Double = 1
+        If MaxPoint <> MinPoint Then Times = DefaultVpp * 2 / (MaxPoint - MinPoint) 'Calculate the times
         Dim newmiddlY As Double = (MaxPoint + MinPoint) / 2
 
         For i = 0 To UBound(Pts)
