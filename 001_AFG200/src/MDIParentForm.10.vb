@@ -318,7 +318,7 @@ Partial Public Class MDIParentForm
                         Couple.Track = "OFF"
                         CplRbFreq.Checked = False
                 End Select
-                If Select1 <> 2 Then
+                If Select1 <> 2 And CH1cobWaveform.SelectedIndex <> 4 Then
                     Ch1FreqNum.Enabled = True
                     Ch1cobFreq.Enabled = True
                 End If
@@ -348,7 +348,7 @@ Partial Public Class MDIParentForm
                         Case 3
                             Call AblePulse2()
                             ChannelTwo.PulseWidth = ChannelOne.PulseWidth
-                            ch2DutySymmNum.Value = ChannelTwo.PulseWidth
+                            ch2DutySymmNum.Value = ChannelTwo.PulseWidth / WidthUnit2
                         Case 4
                             Call AbleNoise2()
                     End Select
