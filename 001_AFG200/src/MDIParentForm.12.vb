@@ -143,8 +143,8 @@ Partial Public Class MDIParentForm
                         Couple.Freq = "OFF"
                         Couple.Track = "OFF"
                 End Select
-                ' Frequency controls are re-enabled for every waveform except when Select2 is 2.
-                If Not (Select2 = 2) Then
+                ' Frequency controls are re-enabled for every waveform except noise, and except when Select2 is 2.
+                If Not (Select2 = 2) And Not (CH2cobWaveform.SelectedIndex = 4) Then
                     Ch2FreqNum.Enabled = True
                     Ch2cobFreq.Enabled = True
                 End If
@@ -166,16 +166,16 @@ Partial Public Class MDIParentForm
                             AbleSine1()
                         Case 1
                             AbleSquare1()
-                            ChannelTwo.SquDuty = ChannelOne.SquDuty
+                            ChannelOne.SquDuty = ChannelTwo.SquDuty
                             ch1DutySymmNum.Value = ChannelTwo.SquDuty
                         Case 2
                             AbleRamp1()
-                            ChannelTwo.RampSYMM = ChannelOne.RampSYMM
+                            ChannelOne.RampSYMM = ChannelTwo.RampSYMM
                             ch1DutySymmNum.Value = ChannelTwo.RampSYMM
                         Case 3
                             AblePulse1()
-                            ChannelTwo.PulseWidth = ChannelOne.PulseWidth
-                            ch1DutySymmNum.Value = ChannelTwo.PulseWidth
+                            ChannelOne.PulseWidth = ChannelTwo.PulseWidth
+                            ch1DutySymmNum.Value = ChannelTwo.PulseWidth / WidthUnit1
                         Case 4
                             AbleNoise1()
                     End Select
