@@ -60,7 +60,7 @@ Partial Public Class MDIParentForm
 
                     If TrackCpl = True Then
                         ChannelOne.PulseWidth = ChannelTwo.PulseWidth
-                        ch1DutySymmNum.Value = ChannelOne.PulseWidth
+                        ch1DutySymmNum.Value = ChannelOne.PulseWidth / WidthUnit2
                         ' Copies the width unit so CH1 interprets its control in the same unit as
                         ' CH2.
                         CH1cobWidth.SelectedIndex = CH2cobWidth.SelectedIndex
