@@ -169,6 +169,7 @@ Partial Public Class MDIParentForm
             ' Held False while ModnumDepth is rewritten, so handlers gated on IsSendOK ignore the
             ' rescale.
             IsSendOK = False
+            Try
             Select Case ModcobDev.SelectedIndex
                 Case 0
                     If TabControl1.SelectedIndex = 0 Then 'Mod1
@@ -249,7 +250,11 @@ Partial Public Class MDIParentForm
                     End If
                     DevUnit = 1000000
             End Select
-            IsSendOK = True
+            Catch ex As Exception
+                MessageBox.Show(ex.ToString)
+            Finally
+                IsSendOK = True
+            End Try
         End If
     End Sub
 
