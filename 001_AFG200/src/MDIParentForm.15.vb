@@ -11,6 +11,7 @@ Partial Public Class MDIParentForm
         If (IsSendOK = True) Then
             IsSendOK = False
 
+            Try
             ' The outer Select picks the modulation type and the inner one picks the unit. Tab 0
             ' reads channel 1's Mod1 and any other tab reads Mod2.
             Select Case ModcobType.SelectedIndex
@@ -170,9 +171,11 @@ Partial Public Class MDIParentForm
             End Select
 
 
-            ' The guard is restored only on this path. There is no Try here, so a throw from the
-            ' Value assignments leaves IsSendOK False.
-            IsSendOK = True
+            ' The guard is restored in Finally, so a throw from the Value assignments still
+            ' leaves IsSendOK True.
+            Finally
+                IsSendOK = True
+            End Try
         End If
     End Sub
 
@@ -241,7 +244,7 @@ Partial Public Class MDIParentForm
                 IsSendOK = False
                 ' The shown number is scaled by sweStopUnit into the stored unit before sending.
                 ' For example, 1.5 with factor 1000 sends 1500.
-                Dim decVal As Decimal = CSng(SweepnumStop.Value) * sweStopUnit
+                Dim decVal As Decimal = SweepnumStop.Value * CDec(sweStopUnit)
                 Dim decString As String = decVal.ToString(cultureFormat)
                 AFG.SendCMD(Channel & "freq:stop " & decString)
                 If TabControl1.SelectedIndex = 0 Then
@@ -451,7 +454,7 @@ Partial Public Class MDIParentForm
             If (IsSendOK = True) Then
                 IsSendOK = False
                 ' For example, 250 shown with factor 0.001 sends 0.25.
-                Dim decVal As Decimal = CSng(SweepnumStart.Value) * sweStartUnit
+                Dim decVal As Decimal = SweepnumStart.Value * CDec(sweStartUnit)
                 Dim decString As String = decVal.ToString(cultureFormat)
                 AFG.SendCMD(Channel & "freq:start " & decString)
                 If TabControl1.SelectedIndex = 0 Then
