@@ -400,6 +400,7 @@ Partial Public Class MDIParentForm
             End If
         Catch ex As Exception
             IsSendOK = True
+            Cursor = Cursors.Default
             MessageBox.Show(ex.ToString)
         End Try
     End Sub
