@@ -134,6 +134,7 @@ Partial Public Class MDIParentForm
                     If TabControl1.SelectedIndex = 0 Then
                         If CH1cobWaveform.SelectedIndex = 3 Or CH1cobWaveform.SelectedIndex = 4 Or CH1cobWaveform.SelectedIndex = 5 Then
                             IsSendOK = True
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
 
@@ -156,6 +157,7 @@ Partial Public Class MDIParentForm
                     Else
                         If CH2cobWaveform.SelectedIndex = 3 Or CH2cobWaveform.SelectedIndex = 4 Or CH2cobWaveform.SelectedIndex = 5 Then
                             IsSendOK = True
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
                         AFG.SendCMD("sour2:burst:stat OFF")
@@ -176,7 +178,6 @@ Partial Public Class MDIParentForm
                     BurstPanel.Enabled = False  '------Disable Burst Panel
                 End If
                 Me.Cursor = Cursors.Default
-            End If
 
             If TabControl1.SelectedIndex = 0 Then
                 If TrackCpl = True Then
@@ -188,6 +189,7 @@ Partial Public Class MDIParentForm
                 End If
             End If
             IsSendOK = True
+            End If
         Catch ex As Exception
             IsSendOK = True
             MessageBox.Show(ex.ToString)
