@@ -141,6 +141,7 @@ Partial Public Class MDIParentForm
                 ' trimmed. Example: start 4000 with length 200 leaves length 96.
                 If ARB1numLength.Value + ARB1numStart.Value > 4096 Then
                     ARB1numLength.Value = 4096 - ARB1numStart.Value
+                    Arb1numFreq.Value = Convert.ToSingle(Arb1numRate.Value) * arbRateUnit1 / Convert.ToSingle(ARB1numLength.Value) / arbFreqUnit1
 
                 End If
                 ' Convert.ToInt32 rounds the Decimal control value, and cultureFormat sets how the
@@ -167,8 +168,8 @@ Partial Public Class MDIParentForm
                 End If
                 AFG.SendCMD("sour1:ARB:outp " & Convert.ToInt32(ARB1numStart.Value).ToString(cultureFormat) & "," & Convert.ToInt32(ARB1numLength.Value).ToString(cultureFormat))
                 ' Output frequency is sample rate over segment length, each scaled by its unit
-                ' factor. Example: rate 200, both factors 1, length 100 gives 2. Only the length
-                ' handlers recalculate it, because the start does not enter the formula.
+                ' factor. Example: rate 200, both factors 1, length 100 gives 2. The start does not
+                ' enter the formula, so it is recalculated only when the length changes.
                 Arb1numFreq.Value = Convert.ToSingle(Arb1numRate.Value) * arbRateUnit1 / Convert.ToSingle(ARB1numLength.Value) / arbFreqUnit1
                 IsSendOK = True
             End If
@@ -186,6 +187,7 @@ Partial Public Class MDIParentForm
                 If ARB2numLength.Value + ARB2numStart.Value > 4096 Then
 
                     ARB2numLength.Value = 4096 - ARB2numStart.Value
+                    Arb2numFreq.Value = Convert.ToSingle(Arb2numRate.Value) * arbRateUnit2 / Convert.ToSingle(ARB2numLength.Value) / arbFreqUnit2
 
                 End If
 
