@@ -441,6 +441,7 @@ Partial Public Class MDIParentForm
             ' at x=i+1 with the same y, so the trace is drawn as flat steps. For example, sample
             ' 10 fills Pic2(20) at x=10 and Pic2(21) at x=11, and the last point sits at x=4000.
             Dim Pic2(2 * CInt(PtsString.Length) - 1) As Point
+            BackBrush.Dispose()
             BackBrush = New SolidBrush(Color.White)
 
             ' Without IsConnect only the cleared background and the channel label are drawn, with
@@ -519,6 +520,9 @@ Partial Public Class MDIParentForm
                 Me.Cursor = Myold
 
             End If
+            Pen.Dispose()
+            If PTSFont IsNot Nothing Then PTSFont.Dispose()
+            If BackBrush IsNot Nothing Then BackBrush.Dispose()
         End Try
     End Sub
 
