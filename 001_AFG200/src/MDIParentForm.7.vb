@@ -91,7 +91,7 @@ Partial Public Class MDIParentForm
     ''' </summary>
     Public Sub ReadSUM2()
         AFG.Delay(200)
-        AFG.SendQuery("sour2:sum:amp?", strDepth)
+        AFG.SendQuery("sour2:sum:ampl?", strDepth)
         ModnumDepth.Value = Val(strDepth)
         Mod2.ModSUM.SumAmpl = Val(strDepth)
         AFG.Delay(200)
