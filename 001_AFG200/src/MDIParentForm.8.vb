@@ -41,9 +41,9 @@ Partial Public Class MDIParentForm
                     CH1cobWaveform.SelectedIndex = 2
                     ConForm.Label1.Text = "Read Source1:RAMP:SYMM"
                     AFG.SendQuery("sour1:ramp:symm?", Symetry)  '讀取SYMM值
+                    AbleRamp1()
                     ch1DutySymmNum.Value = Val(Symetry)
                     ch1Symm = Val(Symetry)
-                    AbleRamp1()
                 Case "PULS"
                     CH1cobWaveform.SelectedIndex = 3
                     AblePulse1()
@@ -180,9 +180,9 @@ Partial Public Class MDIParentForm
                     CH2cobWaveform.SelectedIndex = 2
                     ConForm.Label1.Text = "Read Source2:RAMP:SYMM"
                     AFG.SendQuery("sour2:ramp:symm?", Symetry)  '讀取SYMM值
+                    AbleRamp2()
                     ch2DutySymmNum.Value = Val(Symetry)
                     ch2Symm = Val(Symetry)
-                    AbleRamp2()
                 Case "PULS"
                     CH2cobWaveform.SelectedIndex = 3
                     AblePulse2()
