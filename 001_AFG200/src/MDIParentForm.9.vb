@@ -333,6 +333,7 @@ Partial Public Class MDIParentForm
             ' Without this reset, one failure would leave the guard cleared, and every later
             ' change would only re-sync without sending.
             IsSendOK = True
+            Me.Cursor = Cursors.Default
             MsgBox("Error Occured. Error=" + vbTab + Err.Number.ToString + " , " + Err.Description)
         End Try
     End Sub
@@ -435,6 +436,7 @@ Partial Public Class MDIParentForm
                     End If
                     Me.SweepnumMarker.Enabled = True
                     SweepcobMarker.Enabled = True
+                    SweeprbMarker.Checked = True
                     ' The unit combo is set to index 2 (Hz) before the value is loaded, so the
                     ' number is shown against that unit; its handler does not run while sending is
                     ' off, so its factor is set here with it.
@@ -450,7 +452,6 @@ Partial Public Class MDIParentForm
                     Else
                         Sweep2.Marker = Val(ans)
                     End If
-                    SweeprbMarker.Checked = True
                 Else
                     AFG.SendCMD(Channel & "mark off")
                     If TabControl1.SelectedIndex = 0 Then
