@@ -4,7 +4,7 @@ Module Module2
     ''' Returns milliseconds since Windows started. The count wraps to 0 after 2^32 ms, and Delay
     ''' corrects for that wrap.
     ''' </summary>
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
     Public Const BlankPointValue As Double = -9999
 
     Public CopyPts() As Double
