@@ -39,6 +39,7 @@ Public Class SendForm
                 TextBox1.Text = REPLY
             End If
         Catch ex As Exception
+            TextBox1.Text = "Error: " & ex.Message
         End Try
         ' Outside Try so a failed query still lets the next click send.
         IsSendOK = True
