@@ -189,11 +189,13 @@ Public Class dlgMath
                 ' Maps min..max onto plus or minus DefaultVpp. With max 3, min -1 and DefaultVpp
                 ' 5, the scale is 10/4 = 2.5 and the offset is 1, so 3 becomes 5 and -1 becomes
                 ' -5.
-                VppScale = DefaultVpp * 2 / (maxVpp - minVpp)
-                yOffset = (maxVpp + minVpp) / 2
-                For i = 0 To UBound(OperResult)
-                    OperResult(i) = (OperResult(i) - yOffset) * VppScale
-                Next
+                If maxVpp <> minVpp Then
+                    VppScale = DefaultVpp * 2 / (maxVpp - minVpp)
+                    yOffset = (maxVpp + minVpp) / 2
+                    For i = 0 To UBound(OperResult)
+                        OperResult(i) = (OperResult(i) - yOffset) * VppScale
+                    Next
+                End If
             Else
                 Array.Copy(OperResultTemp, OperResult, OperResult.Length)
             End If
@@ -211,6 +213,9 @@ Public Class dlgMath
         DrawGridWave(Oper1Canvas, Oper1Graphic, picOper1.Width, picOper1.Height, EditLeft, EditTop, EditWidth, EditHeight, Oper1, picOper1.BackColor, 10)
         DrawGridWave(Oper2Canvas, Oper2Graphic, picOper2.Width, picOper2.Height, EditLeft, EditTop, EditWidth, EditHeight, Oper2, picOper2.BackColor, 10)
         DrawGridWave(ResultCanvas, ResultGraphic, picOperResult.Width, picOperResult.Height, EditLeft, EditTop, EditWidth, EditHeight, OperResult, picOperResult.BackColor, 10)
+        Oper1Graphic.Dispose()
+        Oper2Graphic.Dispose()
+        ResultGraphic.Dispose()
     End Sub
 
     Private Sub picOper2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picOper2.Paint
@@ -326,7 +331,9 @@ Public Class dlgMath
                     ' If the last slot got no sample, it is filled from the two last placed
                     ' samples. With 5 source samples and 10 target slots, these are slots 6 and 8
                     ' for slot 9.
-                    If Oper2(UBound(Oper2)) = -9999.0 Then
+                    If UBound(Oper2Temp) = 0 Then
+                        Oper2(UBound(Oper2)) = Oper2Temp(0)
+                    ElseIf Oper2(UBound(Oper2)) = -9999.0 Then
                         j = UBound(Oper2)
                         Do Until Oper2(j) <> -9999.0
                             j -= 1
