@@ -73,9 +73,9 @@ Public Class dlgSetDUTSampleRate
                 End Select
 
                 If SelectChannel = "" Then
-                    AFG.sendcmd("SOURce1:ARB:RATE " & MSRate)
+                    AFG.sendcmd("SOURce1:ARB:RATE " & MSRate.ToString(Globalization.CultureInfo.InvariantCulture))
                 Else
-                    AFG.sendcmd(SelectChannel & "ARB:RATE " & MSRate)
+                    AFG.sendcmd(SelectChannel & "ARB:RATE " & MSRate.ToString(Globalization.CultureInfo.InvariantCulture))
                 End If
                 Delay(300)
                 ' The rate is stored in Sa/s, and only after the command was sent without an
@@ -112,24 +112,23 @@ Public Class dlgSetDUTSampleRate
             End If
 
             ' NumberStyles.Any also accepts an exponent form of the reply.
-            MSRate = Double.Parse(strData, Globalization.NumberStyles.Any)
+            MSRate = Double.Parse(strData, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture)
 
             ' The unit is picked so the shown number stays below 1000 for KSa/s and MSa/s, e.g.
-            ' 2500000 becomes 2.5 MSa/s and 48000 becomes 48 KSa/s. The value is set while the
-            ' previous unit is still selected, so ValueChanged clamps it against that unit's
-            ' limits before the new unit is chosen.
+            ' 2500000 becomes 2.5 MSa/s and 48000 becomes 48 KSa/s. The new unit is chosen
+            ' first, so ValueChanged clamps the value against that unit's limits.
             Select Case MSRate
                 Case Is >= 1000000
-                    nupdnSamplerate.Value = MSRate / 1000000
                     cboFreqUnit.Text = "MSa/s"
+                    nupdnSamplerate.Value = MSRate / 1000000
 
                 Case Is >= 1000
-                    nupdnSamplerate.Value = MSRate / 1000
                     cboFreqUnit.Text = "KSa/s"
+                    nupdnSamplerate.Value = MSRate / 1000
 
                 Case Else
-                    nupdnSamplerate.Value = MSRate
                     cboFreqUnit.Text = "Sa/s"
+                    nupdnSamplerate.Value = MSRate
             End Select
 
         Catch ex As Exception
