@@ -211,6 +211,7 @@ Public Class dlgWaveformSetting
         Dim Pen1 = New Pen(Color.Black) ' the pen for the line
         Dim labelsize As Integer = 11
         Dim Cursor As System.Windows.Forms.Cursor
+        Dim MyFont As Font = Nothing
 
         Try
             Cursor = Me.Cursor
@@ -239,9 +240,12 @@ Public Class dlgWaveformSetting
                 labelsize = 11 * ScaleYPix
             End If
             If labelsize < 4 Then labelsize = 4
-            Dim MyFont As Font
             MyFont = New Font("Arial", labelsize)
             ReDim Qtmp(EditWidth - 1)
+            If MP IsNot Nothing Then
+                MP.MyGraphic.Dispose()
+                MP.Mybmp.Dispose()
+            End If
             MP = New MyCanvas1(picPreviewWave.ClientSize.Width, picPreviewWave.ClientSize.Height, picPreviewWave.BackColor)
             MP.MyGraphic.Clear(picPreviewWave.BackColor)
             ' Margins in data units: 15% extra height, with 5% above the grid, and 12% extra
@@ -349,6 +353,9 @@ Public Class dlgWaveformSetting
             MsgBox(ex.ToString)
         Finally
             If Cursor IsNot Nothing Then Me.Cursor = Cursor
+            If MyFont IsNot Nothing Then MyFont.Dispose()
+            If MyBrush IsNot Nothing Then MyBrush.Dispose()
+            Pen1.Dispose()
         End Try
 
     End Sub
@@ -367,6 +374,7 @@ Public Class dlgWaveformSetting
         ' Draws straight onto the picture box; picPreviewWave_Paint repeats the same drawing when
         ' the control repaints.
         DrawPreviewGraphic(dg)
+        dg.Dispose()
     End Sub
 
     Private Sub FunctionGen()
@@ -892,8 +900,9 @@ Public Class dlgWaveformSetting
         Else
             chinese1 = "波形设置(采样率："
         End If
-        ' ActiveForm1 must exist, since its sample rate is shown in the title.
-        Me.Text = chinese1 & FormatNumber(ActiveForm1.SampleRate, 6, TriState.UseDefault, TriState.UseDefault, TriState.True) & "Hz)"
+        ' The sample rate of ActiveForm1, when it exists, is shown in the title.
+        If ActiveForm1 IsNot Nothing Then SampleRate = ActiveForm1.SampleRate
+        Me.Text = chinese1 & FormatNumber(SampleRate, 6, TriState.UseDefault, TriState.UseDefault, TriState.True) & "Hz)"
 
 
     End Sub
@@ -1096,8 +1105,8 @@ Public Class dlgWaveformSetting
                 End If
                 StopBit = Val(Me.cboStopBit.Text)
 
-                If Me.nupdnBitPoint.Value * (Val(Me.cboBits.Text) + StopBit + ParityBit) > DefaultPoints Then
-                    Me.nupdnBitPoint.Value = Fix(DefaultPoints / (Val(Me.cboBits.Text) + StopBit + ParityBit))
+                If Me.nupdnBitPoint.Value * (Val(Me.cboBits.Text) + StopBit + ParityBit + 1) > DefaultPoints Then
+                    Me.nupdnBitPoint.Value = Fix(DefaultPoints / (Val(Me.cboBits.Text) + StopBit + ParityBit + 1))
                 End If
                 ' DrawGraphic recomputes this only while the dialog is shown, so the frame is counted here.
                 TotalDataBits = StartBit + DataBits + ParityBit + StopBit
