@@ -24,6 +24,7 @@ Public Class frmSendOutProgress
     Dim cmdHeadLen As Integer
     Dim cmdTail As String = vbCrLf
     Dim WriteCompleted As Boolean                                              'USB启用异步发送命令时，标识完成状态
+    Dim WriteFailed As Boolean
     Dim asyncHandle As System.IAsyncResult                                     'USB异步操作时的处理
     Dim SpendPerKB As Double                                                   'Default time for every KB to be sent
     Dim ImportStart As Long                                                    'From instrument input start point
@@ -200,7 +201,7 @@ Public Class frmSendOutProgress
                     Return
                 End If
 
-                If (SendOutWaveStopPoint > 4096) Then
+                If (SendOutWaveStopPoint > 4095) Then
                     If mdiMain.languageOK Then
                         strTips2 = "Wave length for 1 to 4096!"
                     Else
@@ -717,7 +718,7 @@ WriteWaveAFG2000: 'if successful connection
                     End If 'AFG200连接测试
                 Catch Exp As Exception
                     OKonConnect = False
-                    AFG = Nothing
+                    AFG.Dispose()
                     Call Delay(100)
                     i += 1
                     Me.Cursor = StoreCursor
@@ -761,6 +762,7 @@ WriteWaveAFG2000: 'if successful connection
                     AFG.delay(300)  '等待AFG2000响应.
 
                     CurrentPointsRead = 0
+                    ImportFinished = False
                     tickCount0 = timeGetTime()
                     Do
 
@@ -902,6 +904,7 @@ WriteWaveAFG2000: 'if successful connection
             AFG.mbSession.SynchronizeCallbacks = True
             sPrompt = ""
             WriteCompleted = False   '每次调用异步写入命令时，此变量要重新置为False
+            WriteFailed = False
             asyncHandle = AFG.mbSession.BeginWrite(CommandString, New AsyncCallback(AddressOf OnWriteComplete), Nothing)
             '在循环等待写入完成的过程中评估写入状态
             Do Until WriteCompleted = True
@@ -934,6 +937,7 @@ WriteWaveAFG2000: 'if successful connection
                 End If
             Loop
 
+            If WriteFailed Then Return False
             SendCMD_Bin_Asynchronous = True
             Time1 = timeGetTime() - Time0      'Mlisecond of calling and finishing sending
 
@@ -954,12 +958,14 @@ WriteWaveAFG2000: 'if successful connection
         Dim strStateName As String
         Dim strStatusDescription As String
         Try
-            ' WriteCompleted is set only after EndWrite returns without an exception.
+            ' WriteCompleted is set once the write ends; WriteFailed marks an exception from EndWrite.
             AFG.mbSession.EndWrite(result)
             strStatusDescription = AFG.mbSession.LastStatus.ToString()          '返回完成的状态描述
             strStateName = CType(result.AsyncState, Integer).ToString()         '返回写入设备缓冲区的字节数
             WriteCompleted = True
         Catch ex As Exception
+            WriteFailed = True
+            WriteCompleted = True
             MessageBox.Show(ex.Message)
         End Try
     End Sub
