@@ -104,11 +104,11 @@ Partial Public Class mdiMain
         Dim i As Integer
         Dim msg As String
         Try
-            Sw = New System.IO.StreamWriter(FileName, False)
             ' Same layout ReadArbFile expects: three header lines, then one value per line. Start
             ' 100 and stop 199 give Length 100.
             WaveLength = WaveStopPoint - WaveStartPoint + 1
             If Trim(FileName) <> "" Then
+                Sw = New System.IO.StreamWriter(FileName, False)
                 Try
                     Sw.WriteLine("Start:," & CStr(FileStartValue) & ",")
                     Sw.WriteLine("Length:," & CStr(WaveLength) & ",")
@@ -373,9 +373,8 @@ NumberStyles.AllowThousands
         selectEndXsave = Long.Parse(SelectedXLengthToolStripTextBox.Text, style)
         selectStartYsave = Long.Parse(SelectedYToolStripTextBox.Text, style)
         selectEndYsave = Long.Parse(SelectedYStopToolStripTextBox.Text, style)
-        ' Start X is parsed again with thousands separators only, so it must be a non-negative
-        ' integer without spaces or a sign.
-        selectStartXsave = Long.Parse(SelectedXToolStripTextBox.Text, NumberStyles.AllowThousands)
+        ' Start X is parsed again with the same style, so it accepts the same text as above.
+        selectStartXsave = Long.Parse(SelectedXToolStripTextBox.Text, style)
 
         ' A negative length selects backwards: start 100 with length -20 becomes start 80 with
         ' length 20.
