@@ -253,18 +253,20 @@ Partial Public Class mdiMain
             If IsNumeric(AmpToolStripTextBox.Text) Then
                 Try
                     ' Limits must be loaded before clamping. GetAmp handles its own exceptions, so
-                    ' a failed query never reaches the Catch below, and clamping goes on with
-                    ' whatever limits are already stored.
+                    ' a failed query never reaches the Catch below, and the entry is dropped while
+                    ' the limits are still unread.
                     GetAmp()
                     ' Any SelectChannel other than "SOUR1:" is treated as channel 2 and checked
                     ' against MaxAmp2 and MinAmp2.
                     If SelectChannel = "SOUR1:" Then
+                        If Me.MaxAmp1 = 0.0 Then Exit Sub
                         If Val(AmpToolStripTextBox.Text) > Me.MaxAmp1 Then AmpToolStripTextBox.Text = MaxAmp1
                         If Val(AmpToolStripTextBox.Text) < Me.MinAmp1 Then AmpToolStripTextBox.Text = MinAmp1
                         ' Channel 1 uses a fixed command prefix, while channel 2 builds its prefix
                         ' from SelectChannel.
                         AFG.SendCMD("SOURce1:amp " & AmpToolStripTextBox.Text)
                     Else
+                        If Me.MaxAmp2 = 0.0 Then Exit Sub
                         If Val(AmpToolStripTextBox.Text) > Me.MaxAmp2 Then AmpToolStripTextBox.Text = MaxAmp2
                         If Val(AmpToolStripTextBox.Text) < Me.MinAmp2 Then AmpToolStripTextBox.Text = MinAmp2
                         AFG.SendCMD(SelectChannel & "amp " & AmpToolStripTextBox.Text)
@@ -313,6 +315,7 @@ Partial Public Class mdiMain
                 End If
             End If
         Catch ex As Exception
+            If SelectChannel = "SOUR1:" Then MaxAmp1 = 0.0 Else MaxAmp2 = 0.0
             MsgBox("Connected Error!", MsgBoxStyle.OkOnly, "Error")
         End Try
     End Sub
