@@ -12,7 +12,7 @@ static int64_t now_ns(void)
 }
 
 /* Milliseconds since the machine started, wrapping at 2^32 like the DWORD of Windows. */
-int64_t timeGetTime(void)
+uint32_t timeGetTime(void)
 {
     return (uint32_t)(now_ns() / 1000000);
 }
