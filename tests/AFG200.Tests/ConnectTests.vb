@@ -26,7 +26,10 @@ Public Class ConnectTests
     <Fact>
     Public Sub ConnectToAPortThatDoesNotAnswerFails()
         Ui.Run(Sub()
+                   Dim took As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
                    Assert.False(Ui.Connect(Ui.SilentPort))
+                   ' Its *IDN? query gives up after the default timeout of 1 s, not ten times that.
+                   Assert.InRange(took.ElapsedMilliseconds, 0, 5000)
                    Assert.False(Ui.App.MDIParentForm.SendCommandsToolStripMenuItem.Enabled)
                    Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Error Occured"))
                End Sub)

@@ -271,6 +271,10 @@ Public Class EditorTests
                    Assert.Equal({0.0, 80, 150, 240}, {w.EditLeft, w.EditWidth, w.EditTop, w.EditHeight})
                    m.ViewAllToolStripButton.PerformClick()
                    Assert.Equal({0.0, DefaultPoints - 1, DefaultVpp, 2 * DefaultVpp}, {w.EditLeft, w.EditWidth, w.EditTop, w.EditHeight})
+                   ' A selection a few samples wide zooms in too, with its automatic grid.
+                   SelectRange(w, 10, 13)
+                   m.ZoomInToolStripMenuItem.PerformClick()
+                   Assert.Equal(3.0, w.EditWidth)
                End Sub)
     End Sub
 
@@ -680,6 +684,10 @@ Public Class EditorTests
                    Fill(w, Sine(100, 100, 200))
                    Ui.App.mdiMain.ExpandToFitToolStripMenuItem.PerformClick()
                    Assert.Equal({0.0, DefaultVpp, -DefaultVpp}, {Math.Round(w.Pts(0)), Math.Round(w.Pts.Max()), Math.Round(w.Pts.Min())})
+                   ' A flat wave has no range to stretch: it is centred.
+                   Fill(w, {300.0, 300, 300})
+                   Ui.App.mdiMain.ExpandToFitToolStripMenuItem.PerformClick()
+                   Assert.Equal({0.0, 0, 0}, Pts(w, 0, 3))
                End Sub)
     End Sub
 

@@ -126,6 +126,16 @@ Public Class MainWindowTests
                    Assert.Equal("EXT", Ui.Ask("sour1:pm:sour?"))
                    f.ModbutStatOFF.PerformClick()
                    Assert.Equal("0", Ui.Ask("sour1:pm:stat?"))
+                   ' A deviation unit that the shown deviation does not fit in is refused, and
+                   ' the next edit still reaches the instrument.
+                   f.ModbutstatON.PerformClick()
+                   f.ModcobType.SelectedIndex = 1
+                   f.ModcobDev.SelectedIndex = 2
+                   f.ModnumDepth.Value = 100000
+                   f.ModcobDev.SelectedIndex = 0
+                   f.ModcobDev.SelectedIndex = 2
+                   f.ModnumDepth.Value = 5000
+                   Assert.Equal(5000.0, Val(Ui.Ask("sour1:fm:dev?")))
                End Sub)
     End Sub
 

@@ -45,6 +45,14 @@ Public Class ReadBackTests
                    Assert.True(Ui.Connect(keepState:=True))
                    Assert.Equal("ON", f.BurstbutStatON.Text)
                    Assert.Equal("Infinite", f.BurstcobSource.Text)
+                   ' A ramp at symmetry 100 read back onto a panel left in square (duty 1 to 99).
+                   f.SquareToolStripButton.PerformClick()
+                   AFG.SendCMD("sour1:func ramp")
+                   AFG.SendCMD("sour1:ramp:symm 100")
+                   Ui.Messages.Clear()
+                   Assert.True(Ui.Connect(keepState:=True))
+                   Assert.Empty(Ui.Messages)
+                   Assert.Equal(100D, f.ch1DutySymmNum.Value)
                End Sub)
     End Sub
 
