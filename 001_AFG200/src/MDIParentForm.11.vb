@@ -15,7 +15,7 @@ Partial Public Class MDIParentForm
                 IsSendOK = False
                 ' Ch1FreqNum holds the value in the selected unit, so it is scaled to Hz before
                 ' sending.
-                ScaledValue = CType(Ch1FreqNum.Value * FreqUnit, Decimal)
+                ScaledValue = Ch1FreqNum.Value * CDec(FreqUnit)
                 tempString = ScaledValue.ToString(cultureFormat)
 
                 AFG.SendCMD("Source1:freq " & tempString)

@@ -201,9 +201,8 @@ Partial Public Class MDIParentForm
             If IsSendOK Then
                 IsSendOK = False
                 ' The display value times FreqUnit2 gives Hz. For example, 2.5 with FreqUnit2 1000
-                ' sends 2500. The value passes through Single, so only about seven significant
-                ' digits reach the instrument.
-                Dim FreqToSend2 As Decimal = CType(Ch2FreqNum.Value, Single) * FreqUnit2
+                ' sends 2500.
+                Dim FreqToSend2 As Decimal = Ch2FreqNum.Value * CDec(FreqUnit2)
                 Dim StrFreqToSend2 As String = FreqToSend2.ToString(cultureFormat)
                 AFG.SendCMD("Source2:freq " + StrFreqToSend2)
                 AFG.Delay(100)
