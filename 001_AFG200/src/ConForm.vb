@@ -31,7 +31,7 @@ Public Class ConForm
     ''' <summary>
     ''' Picking "Refresh" rebuilds the list, and its preselect raises this event again.
     ''' </summary>
-    Private Sub USBCo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cobCOM.SelectedIndexChanged
+    Private Sub cobCOM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cobCOM.SelectedIndexChanged
         Select Case Me.cobCOM.Text
             Case "Refresh"
                 RefreshCOM()
@@ -45,7 +45,7 @@ Public Class ConForm
 #End Region
 
 #Region "Comm"
-    Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtCancel.Click
+    Private Sub ButtCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtCancel.Click
         Me.Close()
     End Sub
 

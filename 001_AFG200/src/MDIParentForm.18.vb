@@ -50,7 +50,7 @@ Partial Public Class MDIParentForm
             MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub OutputbutCH1OFF_Click_1(sender As Object, e As EventArgs) Handles OutputbutCH1OFF.Click
+    Private Sub OutputbutCH1OFF_Click(sender As Object, e As EventArgs) Handles OutputbutCH1OFF.Click
         Try
             If IsSendOK Then
                 IsSendOK = False
@@ -118,7 +118,7 @@ Partial Public Class MDIParentForm
     ''' The two sync buttons form one toggle: the selected source's button shows its name and the
     ''' other is empty. Both handlers store the choice in ChannelOne.SYNCSour.
     ''' </summary>
-    Private Sub OutputbutSYNCOFF_Click(sender As Object, e As EventArgs) Handles OutputbutSYNCCH1.Click
+    Private Sub OutputbutSYNCCH1_Click(sender As Object, e As EventArgs) Handles OutputbutSYNCCH1.Click
         Try
             If IsSendOK Then
                 IsSendOK = False
@@ -138,7 +138,7 @@ Partial Public Class MDIParentForm
         End Try
 
     End Sub
-    Private Sub OutputbutSYNCON_Click(sender As Object, e As EventArgs) Handles OutputbutSYNCCH2.Click
+    Private Sub OutputbutSYNCCH2_Click(sender As Object, e As EventArgs) Handles OutputbutSYNCCH2.Click
         Try
             If IsSendOK Then
                 IsSendOK = False

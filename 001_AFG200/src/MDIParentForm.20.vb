@@ -131,7 +131,7 @@ Partial Public Class MDIParentForm
     End Sub
 
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ARB1numStart.ValueChanged
+    Private Sub ARB1numStart_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ARB1numStart.ValueChanged
         Try
             If IsSendOK Then
                 ' IsSendOK is cleared first so that setting ARB1numLength below skips its own
@@ -156,7 +156,7 @@ Partial Public Class MDIParentForm
         End Try
     End Sub
 
-    Private Sub NumericUpDown2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ARB1numLength.ValueChanged
+    Private Sub ARB1numLength_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ARB1numLength.ValueChanged
         Try
             If IsSendOK Then
                 IsSendOK = False

@@ -180,7 +180,7 @@ Public Class dlgSetDUTSampleRate
     ''' Changing the unit keeps the number as it is and only clamps it to the new unit's range; it
     ''' does not convert it.
     ''' </summary>
-    Private Sub cboUnit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFreqUnit.SelectedIndexChanged
+    Private Sub cboFreqUnit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFreqUnit.SelectedIndexChanged
         Select Case UCase(cboFreqUnit.Text)
             Case "MSA/S"
                 If CSng(nupdnSamplerate.Value) > SampRateMax Then

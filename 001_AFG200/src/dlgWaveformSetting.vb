@@ -1236,7 +1236,7 @@ Public Class dlgWaveformSetting
         End Try
     End Sub
 
-    Private Sub nupdnLevel_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nupdnLevelHi.ValueChanged
+    Private Sub nupdnLevelHi_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nupdnLevelHi.ValueChanged
         If Me.cboWaveform.Text = "Gaussian Noise" Then
             ' For Gaussian noise, if both levels are above 510, Lo is pulled down to 510; if both
             ' are below -510, Hi is raised to -510.
@@ -1266,7 +1266,7 @@ Public Class dlgWaveformSetting
         Vp = (VHi - VLo) / 2
         DrawGraphic()
     End Sub
-    Private Sub nupdnOffset_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nupdnLevelLo.ValueChanged
+    Private Sub nupdnLevelLo_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nupdnLevelLo.ValueChanged
         If Me.cboWaveform.Text = "Gaussian Noise" Then
             If Me.nupdnLevelHi.Value > 510 And Me.nupdnLevelLo.Value > 510 Then
                 Me.nupdnLevelLo.Value = 510

@@ -40,9 +40,9 @@ Public Class frmSendOutProgress
 
 
     '------------------------------------------------------------
-    'Name: btnInterrupt_Click_1()
+    'Name: btnInterrupt_Click()
     '-------------------------------------------------------------
-    Private Sub btnInterrupt_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInterrupt.Click
+    Private Sub btnInterrupt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInterrupt.Click
         ' InterruptSend stops the RS232/USB chunk loop before its next Write and makes
         ' SendCMD_Bin_Asynchronous terminate its pending write. Setting CountDown to 0 ends the
         ' post-send wait.
@@ -405,7 +405,7 @@ WriteWaveAFG3000:
 
                                     ' The last chunk is clipped to what remains. InterruptSend is
                                     ' tested before each chunk, and the DoEvents at the end of
-                                    ' each pass is what lets btnInterrupt_Click_1 run mid-send.
+                                    ' each pass is what lets btnInterrupt_Click run mid-send.
                                     If (CurrentPos + SendLength) >= cmdByte.Length Then
                                         SendLength = cmdByte.Length - CurrentPos
                                     End If
@@ -454,7 +454,7 @@ WriteWaveAFG3000:
                 End While
 
                 ' After all sections, this runs CountInitVal rounds of AFG.Delay(1000) before
-                ' reporting 100 %. CountDown is also written by btnInterrupt_Click_1 (set to 0)
+                ' reporting 100 %. CountDown is also written by btnInterrupt_Click (set to 0)
                 ' and lblWait_Click (adds CountInitVal).
                 CountDown = CountInitVal
                 While CountDown > 0                                 '倒计时

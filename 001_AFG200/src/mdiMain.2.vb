@@ -227,7 +227,7 @@ Partial Public Class mdiMain
     Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub ExitToolsStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         System.Windows.Forms.Application.Exit()
     End Sub
 
@@ -237,7 +237,7 @@ Partial Public Class mdiMain
 
     End Sub
 
-    Private Sub ViewToolsToolStripMenuItem_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WaveFormToolsToolStripMenuItem.CheckedChanged
+    Private Sub WaveFormToolsToolStripMenuItem_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WaveFormToolsToolStripMenuItem.CheckedChanged
         WaveFormToolsToolStrip.Visible = WaveFormToolsToolStripMenuItem.Checked
     End Sub
 
@@ -331,7 +331,7 @@ Partial Public Class mdiMain
         End If
     End Sub
 
-    Private Sub ZoomToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewAllToolStripMenuItem.Click, ViewAllToolStripButton.Click
+    Private Sub ViewAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewAllToolStripMenuItem.Click, ViewAllToolStripButton.Click
         If ActiveMdiChild Is Nothing Then
             Return
         End If
@@ -523,7 +523,7 @@ Partial Public Class mdiMain
         dlgWaveformSetting.ShowDialog(Me)
     End Sub
 
-    Private Sub ExpFailToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpFallToolStripMenuItem.Click, ExpFallToolStripButton.Click
+    Private Sub ExpFallToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExpFallToolStripMenuItem.Click, ExpFallToolStripButton.Click
         dlgWaveformSetting.cboWaveform.SelectedIndex = 6
         dlgWaveformSetting.ShowDialog(Me)
     End Sub
