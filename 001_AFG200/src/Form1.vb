@@ -802,14 +802,14 @@ Public Class Form1
             mdiMain.CopyToolStripMenuItem.Enabled = True
             mdiMain.CopyToolStripButton.Enabled = True
 
-            mdiMain.EableMathFunction(True)
+            mdiMain.EnableMathFunction(True)
         Else
 
             mdiMain.CutToolStripButton.Enabled = False
             mdiMain.CutToolStripMenuItem.Enabled = False
             mdiMain.CopyToolStripButton.Enabled = False
             mdiMain.CopyToolStripMenuItem.Enabled = False
-            mdiMain.EableMathFunction(False)
+            mdiMain.EnableMathFunction(False)
         End If
         If CopyPts IsNot Nothing Then
             mdiMain.PastToolStripButton.Enabled = True
@@ -904,7 +904,7 @@ Public Class Form1
         EditWidth = Int(EditWidth / 2)
         EditHeight = Int((EditHeight * 0.8) * 1000) / 1000
 
-        ZoomSubThreat()
+        ClampView()
 
         SaveToUndo()
         RedrawForm()
@@ -915,16 +915,16 @@ Public Class Form1
         XCenter = InsertPosition
         YCenter = Pts(InsertPosition)
 
-        ' The width doubles and the height grows by 1.2. ZoomSubThreat then clamps both.
+        ' The width doubles and the height grows by 1.2. ClampView then clamps both.
         EditWidth = Int(EditWidth * 2)
         EditHeight = Int((EditHeight * 1.2) * 1000) / 1000
-        ZoomSubThreat()
+        ClampView()
 
         SaveToUndo()
         RedrawForm()
     End Sub
 
-    Private Sub ZoomSubThreat()
+    Private Sub ClampView()
         ' The view is kept to at least 8 samples and 8 units and at most the full wave. It is then
         ' re-centred and shifted back inside the wave and voltage range.
         If EditWidth < 8 Then EditWidth = 8

@@ -149,11 +149,11 @@ Partial Public Class MDIParentForm
                 ' for this channel.
                 If (TabControl1.SelectedIndex = 0) Then
                     If TrackCpl Then
-                        Call TracBurst1()
+                        Call TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        Call TracBurst2()
+                        Call TrackBurst2()
                     End If
                 End If
 

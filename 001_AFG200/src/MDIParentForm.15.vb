@@ -284,11 +284,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -329,11 +329,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -383,11 +383,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -428,11 +428,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -483,11 +483,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True

@@ -43,11 +43,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -136,11 +136,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
 
@@ -169,11 +169,11 @@ Partial Public Class MDIParentForm
                 End If
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
                 IsSendOK = True
@@ -206,11 +206,11 @@ Partial Public Class MDIParentForm
                 End If
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
                 IsSendOK = True
@@ -244,11 +244,11 @@ Partial Public Class MDIParentForm
                 End If
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
                 IsSendOK = True
@@ -327,11 +327,11 @@ Partial Public Class MDIParentForm
                 End If
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
                 IsSendOK = True

@@ -452,9 +452,9 @@ Partial Public Class MDIParentForm
                 ' Tracking runs on every click, even when sweep was already off, and follows the
                 ' channel of the selected tab.
                 If TabControl1.SelectedIndex = 0 Then
-                    If TrackCpl Then TracSweep1()
+                    If TrackCpl Then TrackSweep1()
                 Else
-                    If TrackCpl Then TracSweep2()
+                    If TrackCpl Then TrackSweep2()
                 End If
 
 

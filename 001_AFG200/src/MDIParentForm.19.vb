@@ -104,11 +104,11 @@ Partial Public Class MDIParentForm
                 ' Tracking runs last, after the mode, buttons and panels are in their new state.
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl = True Then
-                        TracSweep1()
+                        TrackSweep1()
                     End If
                 Else
                     If TrackCpl = True Then
-                        TracSweep2()
+                        TrackSweep2()
                     End If
                 End If
                 IsSendOK = True
@@ -181,11 +181,11 @@ Partial Public Class MDIParentForm
 
             If TabControl1.SelectedIndex = 0 Then
                 If TrackCpl = True Then
-                    TracBurst1()
+                    TrackBurst1()
                 End If
             Else
                 If TrackCpl = True Then
-                    TracBurst2()
+                    TrackBurst2()
                 End If
             End If
             IsSendOK = True
@@ -341,11 +341,11 @@ Partial Public Class MDIParentForm
 
                 If TabControl1.SelectedIndex = 0 Then
                     If TrackCpl = True Then
-                        TracBurst1()
+                        TrackBurst1()
                     End If
                 Else
                     If TrackCpl = True Then
-                        TracBurst2()
+                        TrackBurst2()
                     End If
                 End If
                 IsSendOK = True

@@ -50,8 +50,8 @@ Partial Public Class MDIParentForm
                     If TabControl1.SelectedIndex = 0 Then
                         TrackCh1()
                         TrackMod1()
-                        TracSweep1()
-                        TracBurst1()
+                        TrackSweep1()
+                        TrackBurst1()
 
                         ' After the stored settings, the channel 2 controls are set to match
                         ' channel 1's controls.
@@ -83,8 +83,8 @@ Partial Public Class MDIParentForm
                     Else
                         TrackCh2()
                         TrackMod2()
-                        TracSweep2()
-                        TracBurst2()
+                        TrackSweep2()
+                        TrackBurst2()
 
 
                         Ch1cobAmpl.SelectedIndex = Ch2cobAmpl.SelectedIndex
@@ -317,7 +317,7 @@ Partial Public Class MDIParentForm
 
 
     End Sub
-    Public Sub TracSweep1()
+    Public Sub TrackSweep1()
 
         Select2 = Select1
         Sweep2.Marker = Sweep1.Marker
@@ -330,7 +330,7 @@ Partial Public Class MDIParentForm
         Sweep2.Type = Sweep1.Type
 
     End Sub
-    Public Sub TracBurst1()
+    Public Sub TrackBurst1()
 
 
         Select2 = Select1
@@ -381,7 +381,7 @@ Partial Public Class MDIParentForm
         Mod1.State = Mod2.State
 
     End Sub
-    Public Sub TracSweep2()
+    Public Sub TrackSweep2()
 
         Select1 = Select2
         Sweep1.Marker = Sweep2.Marker
@@ -396,7 +396,7 @@ Partial Public Class MDIParentForm
 
     End Sub
 
-    Public Sub TracBurst2()
+    Public Sub TrackBurst2()
 
         Select1 = Select2
 

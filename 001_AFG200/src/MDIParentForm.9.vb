@@ -398,9 +398,9 @@ Partial Public Class MDIParentForm
                 End If
             End If
             If TabControl1.SelectedIndex = 0 Then
-                If TrackCpl Then TracBurst1()
+                If TrackCpl Then TrackBurst1()
             Else
-                If TrackCpl Then TracBurst2()
+                If TrackCpl Then TrackBurst2()
             End If
             ' The guard is reset on every path, including the CARR branch, which never resets it
             ' itself.
@@ -464,9 +464,9 @@ Partial Public Class MDIParentForm
                     SweeprbMarker.Checked = False
                 End If
                 If TabControl1.SelectedIndex = 0 Then
-                    If TrackCpl Then TracSweep1()
+                    If TrackCpl Then TrackSweep1()
                 Else
-                    If TrackCpl Then TracSweep2()
+                    If TrackCpl Then TrackSweep2()
                 End If
                 IsSendOK = True
             End If

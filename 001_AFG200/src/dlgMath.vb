@@ -159,7 +159,7 @@ Public Class dlgMath
             Case 2
                 Waveform_Multiply()
             Case 3
-                Wave_Absoluate()
+                Wave_Absolute()
             Case 4
                 Wave_Invert()
             Case 5
@@ -249,7 +249,7 @@ Public Class dlgMath
             OperResult(i) = Oper1(i) * Oper2(i)
         Next
     End Sub
-    Private Sub Wave_Absoluate()
+    Private Sub Wave_Absolute()
         If OperResult Is Nothing Then Exit Sub
         Dim i As Integer
         For i = 0 To UBound(OperResult)

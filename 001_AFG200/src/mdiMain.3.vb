@@ -89,7 +89,7 @@ Partial Public Class mdiMain
                     dlgMath.cboOperate.SelectedIndex = 5
                     dlgMath.ShowDialog()
                     dlgMath.Focus()
-                ' Expand to fit works directly, without the dialog, and EableMathFunction does not
+                ' Expand to fit works directly, without the dialog, and EnableMathFunction does not
                 ' toggle it.
                 Case LCase("ExpandToFitToolStripMenuItem")
                     ActiveForm1.ExpandToFit()
@@ -241,7 +241,7 @@ Partial Public Class mdiMain
 
     End Function
 
-    Public Sub EableMathFunction(ByVal En As Boolean)
+    Public Sub EnableMathFunction(ByVal En As Boolean)
         If En Then
             Me.AddToolStripMenuItem.Enabled = True
             Me.SubtractToolStripMenuItem.Enabled = True
