@@ -33,10 +33,10 @@ Public Class COM
                     Me.Open()
                     Delay(100)
                     IDNames = GetIDN()
-                    Module3.IDNames = IDNames
+                    InstrumentState.IDNames = IDNames
                 Else
                     IDNames = GetIDN()
-                    Module3.IDNames = IDNames
+                    InstrumentState.IDNames = IDNames
                 End If
             Catch ex As Exception
                 ErrorCount += 1

@@ -1,4 +1,4 @@
-Module Module1
+Module ColorBlendingModule
 
     ''' <summary>
     ''' Blends a rectangle of a source image into a destination image in place, working on 24bpp

@@ -1,4 +1,4 @@
-Imports AFG200.Module3
+Imports AFG200.InstrumentState
 Partial Public Class MDIParentForm
     Inherits System.Windows.Forms.Form
 

@@ -142,7 +142,7 @@ Partial Public Class MDIParentForm
                 ' Re-enabled before tracking. Tracking only follows a user edit, never the echo
                 ' write.
                 IsSendOK = True
-                If TabControl1.SelectedIndex = 0 Then 'Module1
+                If TabControl1.SelectedIndex = 0 Then 'Mod1
                     If TrackCpl Then
                         TrackMod1()
                     End If

@@ -209,7 +209,7 @@ Partial Public Class MDIParentForm
     ''' </summary>
     Sub LoadSweep1()
         IsSendOK = False
-        If Module3.Select1 = 2 Then
+        If InstrumentState.Select1 = 2 Then
             Ch1FreqNum.Enabled = False
             Ch1cobFreq.Enabled = False
             Ch1PhaseNum.Enabled = False
@@ -252,7 +252,7 @@ Partial Public Class MDIParentForm
     ''' </summary>
     Sub LoadSweep2()
         IsSendOK = False
-        If Module3.Select2 = 2 Then
+        If InstrumentState.Select2 = 2 Then
             Ch2FreqNum.Enabled = False
             Ch2cobFreq.Enabled = False
             Ch2PhaseNum.Enabled = False
@@ -297,7 +297,7 @@ Partial Public Class MDIParentForm
     Sub LoadBurst1()
         BurstcobPeriod.SelectedIndex = 2
         IsSendOK = False
-        If Module3.Select1 = 3 Then
+        If InstrumentState.Select1 = 3 Then
             Ch1FreqNum.Enabled = True
             Ch1cobFreq.Enabled = True
             Ch1PhaseNum.Enabled = False
@@ -337,7 +337,7 @@ Partial Public Class MDIParentForm
         BurstcobPeriod.SelectedIndex = 2
 
         IsSendOK = False
-        If Module3.Select2 = 3 Then
+        If InstrumentState.Select2 = 3 Then
             Ch2FreqNum.Enabled = True
             Ch2cobFreq.Enabled = True
             Ch2PhaseNum.Enabled = False

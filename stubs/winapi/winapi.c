@@ -1,4 +1,4 @@
-/* Stand-in for the Windows API calls that AFG200 declares (COM.vb, Module1.vb):
+/* Stand-in for the Windows API calls that AFG200 declares (COM.vb, EditorGlobals.vb):
  * winmm.dll timeGetTime and Kernel32 QueryPerformanceCounter / QueryPerformanceFrequency.
  * Built as libwinapi.so and mapped to those names with Mono's <dllmap> in App.config. */
 #include <stdint.h>

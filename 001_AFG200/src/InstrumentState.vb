@@ -1,5 +1,5 @@
 Imports System.IO.Ports
-Module Module3
+Module InstrumentState
 
     Public COMPortName As String = "COM1"
     Public USGName As String = ""

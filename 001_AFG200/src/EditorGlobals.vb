@@ -1,4 +1,4 @@
-Module Module2
+Module EditorGlobals
 
     ''' <summary>
     ''' Returns milliseconds since Windows started. The count wraps to 0 after 2^32 ms, and Delay
