@@ -866,7 +866,7 @@ Public Class Form1
         Dim w As Long = SelectEndX - SelectStartX
         Dim h As Long = SelectEndY - SelectStartY
         If h = 0 Or w = 0 Then
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 myStr = "Selection too small!"
             Else
                 myStr = "文件太小！"
@@ -979,7 +979,7 @@ Public Class Form1
         ' exactly.
         If j > UBound(Pts) Then
             'Wave memory full!
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 myStr = "Memory Full!"
             Else
                 myStr = " 存储器已满！"
@@ -1013,7 +1013,7 @@ Public Class Form1
 
         If j > UBound(Pts) + 1 Then
             'Wave memory full!
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 myStr = "Memory Full!"
             Else
                 myStr = " 存储器已满！"

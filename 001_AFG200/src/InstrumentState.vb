@@ -30,8 +30,8 @@ Module InstrumentState
         Dim SYNCSour As String 'CH1|CH2|SYstem
     End Structure
 
-    Public Select1 As Integer = 0 'Select channel1 or channel2
-    Public Select2 As Integer = 0 'Select Waveform or process
+    Public Ch1Mode As Integer = 0 'Channel 1's mode: 0 none, 1 MOD, 2 Sweep, 3 Burst
+    Public Ch2Mode As Integer = 0 'Channel 2's mode, as Ch1Mode
 
     Public IsConnect As Boolean = False
     Public IDNames As String = ""

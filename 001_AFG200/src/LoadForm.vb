@@ -133,9 +133,9 @@ Public Class LoadForm
         End If
         ' The saved mode is 0 none, 1 modulation, 2 sweep or 3 burst, matching the ON button each
         ' case lights. Any other value leaves every status button and panel as it was.
-        Select1 = Val(Strs(12))
-        MDIParentForm.TabControl2.SelectedIndex = Select1
-        Select Case Select1
+        Ch1Mode = Val(Strs(12))
+        MDIParentForm.TabControl2.SelectedIndex = Ch1Mode
+        Select Case Ch1Mode
             Case 0
                 MDIParentForm.SweepbutStatOFF.BackColor = Color.SlateGray
                 MDIParentForm.SweepbutStatOFF.Text = "OFF"
@@ -465,9 +465,9 @@ Public Class LoadForm
         If Val(Strs(1)) = 0 Then
             MDIParentForm.TabControl2.SelectedIndex = Val(Strs(55))
         End If
-        Select2 = Val(Strs(55))
-        MDIParentForm.TabControl2.SelectedIndex = Select2
-        Select Case Select2
+        Ch2Mode = Val(Strs(55))
+        MDIParentForm.TabControl2.SelectedIndex = Ch2Mode
+        Select Case Ch2Mode
             Case 0
                 MDIParentForm.SweepbutStatOFF.BackColor = Color.SlateGray
                 MDIParentForm.SweepbutStatOFF.Text = "OFF"

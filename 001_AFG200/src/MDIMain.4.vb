@@ -254,9 +254,9 @@ Partial Public Class mdiMain
 
     Private Sub SelectAFGToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SelectAFGToolStripMenuItem.Click
         Dim theMsg As String
-        ' The Simplified Chinese handler sets languageOK to False, so False selects the Chinese
+        ' The Simplified Chinese handler sets IsEnglish to False, so False selects the Chinese
         ' message.
-        If languageOK = False Then
+        If IsEnglish = False Then
             theMsg = " 切换AFG将关闭所有窗口！"
         Else
             theMsg = "Change it will be closing all FORM!"
@@ -288,9 +288,9 @@ Partial Public Class mdiMain
 
     End Sub
     Private Sub ChinesesimpleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChinesesimpleToolStripMenuItem.Click
-        ' SelectAFGToolStripMenuItem_Click reads languageOK to choose its message text, so this
+        ' SelectAFGToolStripMenuItem_Click reads IsEnglish to choose its message text, so this
         ' must be set for the switch to reach that message.
-        languageOK = False
+        IsEnglish = False
         '菜单项
         FileMenu.Text = "文件(&F)"
         ' The letter after & stays the access key, so the Latin shortcut letters still work with

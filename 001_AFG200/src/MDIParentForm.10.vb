@@ -235,10 +235,10 @@ Partial Public Class MDIParentForm
             ' restores the old waveform text and re-enters this handler.
             If IsSendOK = True Then
                 IsSendOK = False
-                ' Select1 mirrors TabControl2 for channel 1: 0 means nothing is active, 1
+                ' Ch1Mode mirrors TabControl2 for channel 1: 0 means nothing is active, 1
                 ' modulation, 2 sweep and 3 burst. Waveform indexes are 0 sine, 1 square, 2 ramp,
                 ' 3 pulse, 4 noise and 5 user.
-                Select Case Select1
+                Select Case Ch1Mode
                     Case 0
                     Case 1
                         ' Under modulation, pulse is refused for modulation types 1 and 2, noise
@@ -318,11 +318,11 @@ Partial Public Class MDIParentForm
                         Couple.Track = "OFF"
                         CplRbFreq.Checked = False
                 End Select
-                If Select1 <> 2 And CH1cobWaveform.SelectedIndex <> 4 Then
+                If Ch1Mode <> 2 And CH1cobWaveform.SelectedIndex <> 4 Then
                     Ch1FreqNum.Enabled = True
                     Ch1cobFreq.Enabled = True
                 End If
-                If Select1 <> 0 Then
+                If Ch1Mode <> 0 Then
                     Ch1PhaseNum.Enabled = False
                 End If
                 ' This is stored only after SendWaveform, so it always names the last waveform
@@ -387,10 +387,10 @@ Partial Public Class MDIParentForm
                     Channel = "Source1:"
                     ' Set while IsSendOK is False, so handlers raised by this tab change skip
                     ' sending.
-                    TabControl2.SelectedIndex = Select1
+                    TabControl2.SelectedIndex = Ch1Mode
                     ' Exactly one of modulation, sweep or burst shows ON and has its panel
                     ' enabled. In Case 0 all three show OFF and every panel is disabled.
-                    Select Case Select1
+                    Select Case Ch1Mode
                         Case 0
                             SweepbutStatOFF.BackColor = Color.SlateGray
                             SweepbutStatOFF.Text = "OFF"
@@ -466,8 +466,8 @@ Partial Public Class MDIParentForm
                 Else
                     Channel = "Source2:"
                     AFG.SendCMD("sour2")
-                    TabControl2.SelectedIndex = Select2
-                    Select Case Select2
+                    TabControl2.SelectedIndex = Ch2Mode
+                    Select Case Ch2Mode
                         Case 0
                             SweepbutStatOFF.BackColor = Color.SlateGray
                             SweepbutStatOFF.Text = "OFF"

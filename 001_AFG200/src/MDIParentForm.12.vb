@@ -66,7 +66,7 @@ Partial Public Class MDIParentForm
             ' back to True, or the panel stops sending.
             If IsSendOK Then
                 IsSendOK = False
-                Select Case Select2
+                Select Case Ch2Mode
                     Case 0
                     Case 1
                         ' The combo is put back to the stored waveform while the guard is still
@@ -143,13 +143,13 @@ Partial Public Class MDIParentForm
                         Couple.Freq = "OFF"
                         Couple.Track = "OFF"
                 End Select
-                ' Frequency controls are re-enabled for every waveform except noise, and except when Select2 is 2.
-                If Not (Select2 = 2) And Not (CH2cobWaveform.SelectedIndex = 4) Then
+                ' Frequency controls are re-enabled for every waveform except noise, and except when Ch2Mode is 2.
+                If Not (Ch2Mode = 2) And Not (CH2cobWaveform.SelectedIndex = 4) Then
                     Ch2FreqNum.Enabled = True
                     Ch2cobFreq.Enabled = True
                 End If
 
-                If Not (Select2 = 0) Then
+                If Not (Ch2Mode = 0) Then
                     Ch2PhaseNum.Enabled = False
                 End If
 

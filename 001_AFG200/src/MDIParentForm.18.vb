@@ -219,7 +219,7 @@ Partial Public Class MDIParentForm
                         AFG.Delay(200)
                         ' Modulation off returns the channel to mode 0 before tracking runs, so
                         ' TrackMod1 is called with the new mode already recorded.
-                        Select1 = 0
+                        Ch1Mode = 0
                         If TrackCpl Then TrackMod1()
                         ' Phase is enabled again only for waveforms other than index 1 and 3. For
                         ' those two the phase box is left as it is.
@@ -233,7 +233,7 @@ Partial Public Class MDIParentForm
                         ModbutstatON.Text = ""
                         ModbutstatON.BackColor = Drawing.Color.White  '背景颜色
                         AFG.Delay(200)
-                        Select2 = 0
+                        Ch2Mode = 0
                         If TrackCpl Then TrackMod2()
                         If Not (CH2cobWaveform.SelectedIndex = 1 Or CH2cobWaveform.SelectedIndex = 3) Then
                             Ch2PhaseNum.Enabled = True
@@ -289,11 +289,11 @@ Partial Public Class MDIParentForm
                                     Exit Sub
                                 End If
                         End Select
-                        ' Select1 holds the channel 1 mode: 0 none, 1 modulation, 2 sweep, 3
+                        ' Ch1Mode holds the channel 1 mode: 0 none, 1 modulation, 2 sweep, 3
                         ' burst. Turning modulation on replaces sweep or burst, so their buttons
                         ' and panels are set back to OFF. On this path only the sync mode command
                         ' is sent, not a sweep or burst stat OFF.
-                        If Select1 = 2 Then   '之前开了扫频
+                        If Ch1Mode = 2 Then   '之前开了扫频
                             SweepbutStatOFF.BackColor = Drawing.Color.SlateGray   '背景颜色
                             SweepbutStatOFF.Text = "OFF"
                             SweepbutStatON.BackColor = Drawing.Color.White   '背景颜色
@@ -306,7 +306,7 @@ Partial Public Class MDIParentForm
                             Ch1cobFreq.Enabled = True
                             AFG.SendCMD("OUTP1:SYNC:MODE CARR")
                             AFG.Delay(200)
-                        ElseIf Select1 = 3 Then  '之前开了扫追
+                        ElseIf Ch1Mode = 3 Then  '之前开了扫追
                             BurstbutStatOFF.Text = "OFF"
                             BurstbutStatOFF.BackColor = Drawing.Color.SlateGray   '背景颜色
                             BurstbutStatON.Text = ""
@@ -323,15 +323,15 @@ Partial Public Class MDIParentForm
                         ModbutStatOFF.BackColor = Drawing.Color.White   '背景颜色
                         AFG.Delay(200)
 
-                        ' Select1 is set only after the ON command, so a failed send leaves the
+                        ' Ch1Mode is set only after the ON command, so a failed send leaves the
                         ' earlier mode recorded.
-                        Select1 = 1
+                        Ch1Mode = 1
 
                         LoadMod1()
                         If TrackCpl Then TrackMod1()
                     Else
                         ' Channel 2 applies the same waveform rules and mode hand-over as channel
-                        ' 1, using Select2 and the CH2 controls.
+                        ' 1, using Ch2Mode and the CH2 controls.
                         Select Case CH2cobWaveform.SelectedIndex
                             Case 3
                                 If ModcobType.SelectedIndex = 1 Or ModcobType.SelectedIndex = 2 Then
@@ -355,7 +355,7 @@ Partial Public Class MDIParentForm
                                     Exit Sub
                                 End If
                         End Select
-                        If Select2 = 2 Then   '之前开了扫频
+                        If Ch2Mode = 2 Then   '之前开了扫频
                             SweepbutStatOFF.BackColor = Drawing.Color.SlateGray   '背景颜色
                             SweepbutStatOFF.Text = "OFF"
                             SweepbutStatON.BackColor = Drawing.Color.White   '背景颜色
@@ -365,7 +365,7 @@ Partial Public Class MDIParentForm
                             Ch2cobFreq.Enabled = True
                             AFG.SendCMD("OUTP2:SYNC:MODE CARR")
                             AFG.Delay(200)
-                        ElseIf Select2 = 3 Then  '之前开了扫追
+                        ElseIf Ch2Mode = 3 Then  '之前开了扫追
                             BurstbutStatOFF.Text = "OFF"
                             BurstbutStatOFF.BackColor = Drawing.Color.SlateGray   '背景颜色
                             BurstbutStatON.Text = ""
@@ -378,9 +378,9 @@ Partial Public Class MDIParentForm
                         ModbutStatOFF.Text = ""
                         ModbutStatOFF.BackColor = Drawing.Color.White   '背景颜色
                         AFG.Delay(200)
-                        ' Select2 is set only after the ON command, so a failed send keeps the
+                        ' Ch2Mode is set only after the ON command, so a failed send keeps the
                         ' earlier mode.
-                        Select2 = 1
+                        Ch2Mode = 1
                         LoadMod2()
                         If TrackCpl Then TrackMod2()
                     End If
@@ -422,7 +422,7 @@ Partial Public Class MDIParentForm
                         SweepbutStatON.Text = ""
                         ' Mode 0 means no sweep, modulation or burst on channel 1, so the
                         ' frequency and phase controls become editable again.
-                        Select1 = 0
+                        Ch1Mode = 0
                         If Not (CH1cobWaveform.SelectedIndex = 1 Or CH1cobWaveform.SelectedIndex = 3) Then
                             Ch1PhaseNum.Enabled = True
                         End If
@@ -437,7 +437,7 @@ Partial Public Class MDIParentForm
                         SweepbutStatOFF.Text = "OFF"
                         SweepbutStatON.BackColor = Drawing.Color.White   '背景颜色
                         SweepbutStatON.Text = ""
-                        Select2 = 0
+                        Ch2Mode = 0
                         If Not (CH2cobWaveform.SelectedIndex = 1 Or CH2cobWaveform.SelectedIndex = 3) Then
                             Ch2PhaseNum.Enabled = True
                         End If

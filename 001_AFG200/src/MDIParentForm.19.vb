@@ -25,16 +25,16 @@ Partial Public Class MDIParentForm
                             MessageBox.Show("Sweep function can not be performed under current setting.")
                             Exit Sub
                         End If
-                        ' Select1 holds channel 1's mode: 0 none, 1 modulation, 2 sweep, 3 burst.
+                        ' Ch1Mode holds channel 1's mode: 0 none, 1 modulation, 2 sweep, 3 burst.
                         ' Only one is kept. The previous mode's buttons and panel are reset on
                         ' screen, but no command for that mode is sent here.
-                        If Select1 = 1 Then
+                        If Ch1Mode = 1 Then
                             ModbutStatOFF.Text = "OFF"
                             ModbutStatOFF.BackColor = Color.SlateGray
                             ModbutstatON.Text = ""
                             ModbutstatON.BackColor = Color.White
                             ModPanel.Enabled = False
-                        ElseIf Select1 = 3 Then
+                        ElseIf Ch1Mode = 3 Then
                             BurstbutStatOFF.Text = "OFF"
                             BurstbutStatOFF.BackColor = Color.SlateGray
                             BurstbutStatON.Text = ""
@@ -52,9 +52,9 @@ Partial Public Class MDIParentForm
                         SweepbutStatOFF.Text = ""
                         SweepbutStatON.BackColor = Color.DeepSkyBlue
                         SweepbutStatON.Text = "ON"
-                        ' Select1 is set only after the instrument commands, so a failing SendCMD
+                        ' Ch1Mode is set only after the instrument commands, so a failing SendCMD
                         ' leaves the recorded mode unchanged.
-                        Select1 = 2
+                        Ch1Mode = 2
                         LoadSweep1()
                     Else
                         If CH2cobWaveform.SelectedIndex = 3 Or CH2cobWaveform.SelectedIndex = 4 Or CH2cobWaveform.SelectedIndex = 5 Then
@@ -63,13 +63,13 @@ Partial Public Class MDIParentForm
                             MessageBox.Show("Sweep function can not be performed under current setting.")
                             Exit Sub
                         End If
-                        If Select2 = 1 Then
+                        If Ch2Mode = 1 Then
                             ModbutStatOFF.Text = "OFF"
                             ModbutStatOFF.BackColor = Color.SlateGray
                             ModbutstatON.Text = ""
                             ModbutstatON.BackColor = Color.White
                             ModPanel.Enabled = False
-                        ElseIf Select2 = 3 Then
+                        ElseIf Ch2Mode = 3 Then
                             BurstbutStatOFF.Text = "OFF"
                             BurstbutStatOFF.BackColor = Color.SlateGray
                             BurstbutStatON.Text = ""
@@ -86,7 +86,7 @@ Partial Public Class MDIParentForm
                         SweepbutStatOFF.Text = ""
                         SweepbutStatON.BackColor = Color.DeepSkyBlue
                         SweepbutStatON.Text = "ON"
-                        Select2 = 2
+                        Ch2Mode = 2
                         LoadSweep2()
                     End If
 
@@ -146,9 +146,9 @@ Partial Public Class MDIParentForm
                         BurstbutStatOFF.BackColor = Color.SlateGray
                         BurstbutStatON.Text = ""
                         BurstbutStatON.BackColor = Color.White
-                        ' Select1 = 0 records that channel 1 has no mode, which allows frequency
+                        ' Ch1Mode = 0 records that channel 1 has no mode, which allows frequency
                         ' coupling again.
-                        Select1 = 0
+                        Ch1Mode = 0
 
                         If Not (CH1cobWaveform.SelectedIndex = 1 Or CH1cobWaveform.SelectedIndex = 3) Then   '------Disable phase when Acos or Asin
                             Ch1PhaseNum.Enabled = True '------Enable phase
@@ -168,7 +168,7 @@ Partial Public Class MDIParentForm
                         BurstbutStatOFF.BackColor = Color.SlateGray
                         BurstbutStatON.Text = ""
                         BurstbutStatON.BackColor = Color.White
-                        Select2 = 0
+                        Ch2Mode = 0
 
                         If Not (CH2cobWaveform.SelectedIndex = 1 Or CH2cobWaveform.SelectedIndex = 3) Then   '------Disable phase when Acos or Asin
                             Ch2PhaseNum.Enabled = True '------Enable phase
@@ -212,13 +212,13 @@ Partial Public Class MDIParentForm
                             MessageBox.Show("Burst function can not be performed under current setting.")
                             Exit Sub
                         End If
-                        If Select1 = 1 Then
+                        If Ch1Mode = 1 Then
                             ModbutStatOFF.Text = "OFF"
                             ModbutStatOFF.BackColor = Color.SlateGray
                             ModbutstatON.Text = ""
                             ModbutstatON.BackColor = Color.White
                             ModPanel.Enabled = False
-                        ElseIf Select1 = 2 Then
+                        ElseIf Ch1Mode = 2 Then
                             SweepbutStatOFF.BackColor = Color.SlateGray
                             SweepbutStatOFF.Text = "OFF"
                             SweepbutStatON.BackColor = Color.White
@@ -267,9 +267,9 @@ Partial Public Class MDIParentForm
                         BurstbutStatOFF.BackColor = Color.White
                         BurstbutStatON.Text = "ON"
                         BurstbutStatON.BackColor = Color.DeepSkyBlue
-                        ' Select1 is set to 3 before LoadBurst1 runs, after both commands have
+                        ' Ch1Mode is set to 3 before LoadBurst1 runs, after both commands have
                         ' been sent.
-                        Select1 = 3
+                        Ch1Mode = 3
                         LoadBurst1()
                     Else
                         If CH2cobWaveform.SelectedIndex = 3 Or CH2cobWaveform.SelectedIndex = 4 Or CH2cobWaveform.SelectedIndex = 5 Then
@@ -278,13 +278,13 @@ Partial Public Class MDIParentForm
                             MessageBox.Show("Burst function can not be performed under current setting.")
                             Exit Sub
                         End If
-                        If Select2 = 1 Then
+                        If Ch2Mode = 1 Then
                             ModbutStatOFF.Text = "OFF"
                             ModbutStatOFF.BackColor = Color.SlateGray
                             ModbutstatON.Text = ""
                             ModbutstatON.BackColor = Color.White
                             ModPanel.Enabled = False
-                        ElseIf Select2 = 2 Then
+                        ElseIf Ch2Mode = 2 Then
                             SweepbutStatOFF.BackColor = Color.SlateGray
                             SweepbutStatOFF.Text = "OFF"
                             SweepbutStatON.BackColor = Color.White
@@ -325,7 +325,7 @@ Partial Public Class MDIParentForm
                         BurstbutStatOFF.BackColor = Color.White
                         BurstbutStatON.Text = "ON"
                         BurstbutStatON.BackColor = Color.DeepSkyBlue
-                        Select2 = 3
+                        Ch2Mode = 3
                         LoadBurst2()
                     End If
                     BurstPanel.Enabled = True  '------Enable Burst Panel
@@ -381,7 +381,7 @@ Partial Public Class MDIParentForm
                     End If
                     ' Frequency coupling is refused while either channel has modulation, sweep or
                     ' burst on. This is why turning sweep or burst on clears FreqCpl.
-                    If Select1 <> 0 Or Select2 <> 0 Then
+                    If Ch1Mode <> 0 Or Ch2Mode <> 0 Then
                         MessageBox.Show("Modulation mode does not support frequency coupling")
                         IsSendOK = True
                         Exit Sub

@@ -285,9 +285,9 @@ Partial Public Class MDIParentForm
     ''' </summary>
     Public Sub TrackMod1()
 
-        ' Each track routine copies Select1 into Select2, so any of them alone leaves the
+        ' Each track routine copies Ch1Mode into Ch2Mode, so any of them alone leaves the
         ' selection matched.
-        Select2 = Select1
+        Ch2Mode = Ch1Mode
         Mod2.ModAM.AmFreq = Mod1.ModAM.AmFreq
         Mod2.ModAM.Depth = Mod1.ModAM.Depth
         Mod2.ModAM.Shape = Mod1.ModAM.Shape
@@ -319,7 +319,7 @@ Partial Public Class MDIParentForm
     End Sub
     Public Sub TrackSweep1()
 
-        Select2 = Select1
+        Ch2Mode = Ch1Mode
         Sweep2.Marker = Sweep1.Marker
         Sweep2.MarkerON = Sweep1.MarkerON
         Sweep2.Source = Sweep1.Source
@@ -333,7 +333,7 @@ Partial Public Class MDIParentForm
     Public Sub TrackBurst1()
 
 
-        Select2 = Select1
+        Ch2Mode = Ch1Mode
         Burst2.Cycles = Burst1.Cycles
         Burst2.Delay = Burst1.Delay
         Burst2.Infinite = Burst1.Infinite
@@ -352,7 +352,7 @@ Partial Public Class MDIParentForm
     Public Sub TrackMod2()
 
 
-        Select1 = Select2
+        Ch1Mode = Ch2Mode
 
         Mod1.ModAM.AmFreq = Mod2.ModAM.AmFreq
         Mod1.ModAM.Depth = Mod2.ModAM.Depth
@@ -383,7 +383,7 @@ Partial Public Class MDIParentForm
     End Sub
     Public Sub TrackSweep2()
 
-        Select1 = Select2
+        Ch1Mode = Ch2Mode
         Sweep1.Marker = Sweep2.Marker
         Sweep1.MarkerON = Sweep2.MarkerON
         Sweep1.Source = Sweep2.Source
@@ -398,7 +398,7 @@ Partial Public Class MDIParentForm
 
     Public Sub TrackBurst2()
 
-        Select1 = Select2
+        Ch1Mode = Ch2Mode
 
         Burst1.Cycles = Burst2.Cycles
         Burst1.Delay = Burst2.Delay

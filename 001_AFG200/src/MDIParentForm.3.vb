@@ -33,7 +33,7 @@ Partial Public Class MDIParentForm
         ChannelOne.SquDuty = 50 ':SOUR A   :SQU
         ChannelOne.PulseWidth = 0.00005 ':SOUR A   :PULS
         ChannelOne.RampSYMM = 50 ':SOUR A   :RAMP
-        Select1 = 0
+        Ch1Mode = 0
 
         Mod1.State = "AM"
         'May need to disabe
@@ -108,9 +108,9 @@ Partial Public Class MDIParentForm
         ChannelTwo.PulseWidth = 0.00005 ':SOUR A   :PULS
         ChannelTwo.RampSYMM = 50 ':SOUR A   :RAMP
 
-        ' Select2 through ARB2 repeat channel one's defaults value for value. Keep both blocks in
+        ' Ch2Mode through ARB2 repeat channel one's defaults value for value. Keep both blocks in
         ' step when a default changes.
-        Select2 = 0
+        Ch2Mode = 0
         Mod2.State = "AM"
         'May need to disabe
         Mod2.ModAM.Source = "INT" 'AM...

@@ -17,7 +17,7 @@ Partial Public Class MDIParentForm
         ' sending is off, when the unit handlers do not run, so their factors are set here.
         ModFreqUnit = 1
         DevUnit = 1
-        If Select1 = 1 Then
+        If Ch1Mode = 1 Then
             Ch1FreqNum.Enabled = True
             Ch1cobFreq.Enabled = True
             Ch1PhaseNum.Enabled = False
@@ -109,7 +109,7 @@ Partial Public Class MDIParentForm
         IsSendOK = True
     End Sub
     ''' <summary>
-    ''' Same as LoadMod1, but reads Mod2 and Select2. Keep the two routines in step.
+    ''' Same as LoadMod1, but reads Mod2 and Ch2Mode. Keep the two routines in step.
     ''' </summary>
     Sub LoadMod2()
         IsSendOK = False
@@ -121,7 +121,7 @@ Partial Public Class MDIParentForm
         ModFreqUnit = 1
         DevUnit = 1
 
-        If Select2 = 1 Then
+        If Ch2Mode = 1 Then
             Ch2FreqNum.Enabled = True
             Ch2cobFreq.Enabled = True
             Ch2PhaseNum.Enabled = False
@@ -209,7 +209,7 @@ Partial Public Class MDIParentForm
     ''' </summary>
     Sub LoadSweep1()
         IsSendOK = False
-        If InstrumentState.Select1 = 2 Then
+        If InstrumentState.Ch1Mode = 2 Then
             Ch1FreqNum.Enabled = False
             Ch1cobFreq.Enabled = False
             Ch1PhaseNum.Enabled = False
@@ -248,11 +248,11 @@ Partial Public Class MDIParentForm
         IsSendOK = True
     End Sub
     ''' <summary>
-    ''' Same as LoadSweep1, for Sweep2 and Select2.
+    ''' Same as LoadSweep1, for Sweep2 and Ch2Mode.
     ''' </summary>
     Sub LoadSweep2()
         IsSendOK = False
-        If InstrumentState.Select2 = 2 Then
+        If InstrumentState.Ch2Mode = 2 Then
             Ch2FreqNum.Enabled = False
             Ch2cobFreq.Enabled = False
             Ch2PhaseNum.Enabled = False
@@ -297,7 +297,7 @@ Partial Public Class MDIParentForm
     Sub LoadBurst1()
         BurstcobPeriod.SelectedIndex = 2
         IsSendOK = False
-        If InstrumentState.Select1 = 3 Then
+        If InstrumentState.Ch1Mode = 3 Then
             Ch1FreqNum.Enabled = True
             Ch1cobFreq.Enabled = True
             Ch1PhaseNum.Enabled = False
@@ -331,13 +331,13 @@ Partial Public Class MDIParentForm
         IsSendOK = True
     End Sub
     ''' <summary>
-    ''' Same as LoadBurst1, for Burst2 and Select2.
+    ''' Same as LoadBurst1, for Burst2 and Ch2Mode.
     ''' </summary>
     Sub LoadBurst2()
         BurstcobPeriod.SelectedIndex = 2
 
         IsSendOK = False
-        If InstrumentState.Select2 = 3 Then
+        If InstrumentState.Ch2Mode = 3 Then
             Ch2FreqNum.Enabled = True
             Ch2cobFreq.Enabled = True
             Ch2PhaseNum.Enabled = False

@@ -23,7 +23,7 @@ Partial Public Class MDIParentForm
             AFG.Delay(200)
             If Val(responce) = 1 Then
                 TabControl2.SelectedIndex = 3
-                Select1 = 3
+                Ch1Mode = 3
                 Burst1.State = True
                 ' This read also writes to the instrument: burst mode is forced to triggered
                 ' whenever burst is on.
@@ -149,7 +149,7 @@ Partial Public Class MDIParentForm
     End Function
 
     ''' <summary>
-    ''' Same steps as ReadBurst1, using sour2/outp2, Burst2 and Select2. It writes to the same
+    ''' Same steps as ReadBurst1, using sour2/outp2, Burst2 and Ch2Mode. It writes to the same
     ''' controls, so whichever channel is read last is the one shown.
     ''' </summary>
     Public Function ReadBurst2() As Boolean
@@ -162,7 +162,7 @@ Partial Public Class MDIParentForm
             AFG.Delay(200)
             If Val(responce) = 1 Then
                 TabControl2.SelectedIndex = 3
-                Select2 = 3
+                Ch2Mode = 3
                 Burst2.State = True
                 ' Forces triggered burst mode on channel 2 as well.
                 AFG.SendCMD("sour2:burst:mod TRIG")

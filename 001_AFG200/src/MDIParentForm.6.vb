@@ -35,7 +35,7 @@ Partial Public Class MDIParentForm
             ' Val parses leading numeric text and gives 0 for a non-numeric reply, so any
             ' reply that does not parse to 1 counts as sweep off.
             If Val(strSTAT) = 1 Then
-                Select1 = 2
+                Ch1Mode = 2
                 Me.TabControl2.SelectedIndex = 2
                 Sweep1.State = True
 
@@ -143,7 +143,7 @@ Partial Public Class MDIParentForm
             AFG.Delay(200)
             If Val(strSTAT) = 1 Then
                 Me.TabControl2.SelectedIndex = 2
-                Select2 = 2
+                Ch2Mode = 2
                 Sweep2.State = True
                 Dim _STSour2, _strSource As String
 

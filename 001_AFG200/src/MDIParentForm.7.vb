@@ -143,32 +143,32 @@ Partial Public Class MDIParentForm
             AFG.SendQuery("sour2:am:stat?", strState)
             ' Val gives 0 for an empty or non-numeric reply, so such a reply counts as off.
             If Val(strState) = 1 Then
-                Select2 = 1
+                Ch2Mode = 1
                 TabControl2.SelectedIndex = 1
                 ' ModcobType indices 0 to 4 follow the probe order AM, FM, FSK, PM, SUM.
                 ModcobType.SelectedIndex = 0
                 Mod2.State = "AM"
                 Return (True)
             Else
-                ' Select2 ends at 0 when no modulation is on.
-                Select2 = 0
+                ' Ch2Mode ends at 0 when no modulation is on.
+                Ch2Mode = 0
             End If
 
             AFG.SendQuery("sour2:fm:stat?", strState1)
             If Val(strState1) = 1 Then
-                Select2 = 1
+                Ch2Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 1
                 Mod2.State = "FM"
                 ModcobDev.Visible = True
                 Return (True)
             Else
-                Select2 = 0
+                Ch2Mode = 0
             End If
 
             AFG.SendQuery("sour2:fsk:stat?", strState2)
             If Val(strState2) = 1 Then
-                Select2 = 1
+                Ch2Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 2
                 Mod2.State = "FSK"
@@ -179,29 +179,29 @@ Partial Public Class MDIParentForm
                 ModcobShape.Visible = False
                 Return (True)
             Else
-                Select2 = 0
+                Ch2Mode = 0
             End If
 
             AFG.SendQuery("sour2:pm:stat?", strState3)
             If Val(strState3) = 1 Then
-                Select2 = 1
+                Ch2Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 3
                 Mod2.State = "PM"
                 Return (True)
             Else
-                Select2 = 0
+                Ch2Mode = 0
             End If
 
             AFG.SendQuery("sour2:sum:stat?", strState4)
             If Val(strState4) = 1 Then
-                Select2 = 1
+                Ch2Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 4
                 Mod2.State = "SUM"
                 Return (True)
             Else
-                Select2 = 0
+                Ch2Mode = 0
             End If
 
             IsSendOK = True
@@ -217,7 +217,7 @@ Partial Public Class MDIParentForm
     End Function
 
     ''' <summary>
-    ''' Channel 1 counterpart of ReadMod2, setting Select1 and Mod1.State in the same probe order.
+    ''' Channel 1 counterpart of ReadMod2, setting Ch1Mode and Mod1.State in the same probe order.
     ''' </summary>
     Public Function ReadMod1() As Boolean
 
@@ -231,30 +231,30 @@ Partial Public Class MDIParentForm
 
             AFG.SendQuery("sour1:am:stat?", strState)
             If Val(strState) = 1 Then
-                Select1 = 1
+                Ch1Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 0
                 Mod1.State = "AM"
                 Return (True)
             Else
-                Select1 = 0
+                Ch1Mode = 0
             End If
 
             AFG.SendQuery("sour1:fm:stat?", strState1)
             If Val(strState1) = 1 Then
-                Select1 = 1
+                Ch1Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 1
                 Mod1.State = "FM"
                 ModcobDev.Visible = True
                 Return (True)
             Else
-                Select1 = 0
+                Ch1Mode = 0
             End If
 
             AFG.SendQuery("sour1:fsk:stat?", strState2)
             If Val(strState2) = 1 Then
-                Select1 = 1
+                Ch1Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 2
                 Mod1.State = "FSK"
@@ -263,29 +263,29 @@ Partial Public Class MDIParentForm
                 ModcobShape.Visible = False
                 Return (True)
             Else
-                Select1 = 0
+                Ch1Mode = 0
             End If
 
             AFG.SendQuery("sour1:pm:stat?", strState3)
             If Val(strState3) = 1 Then
-                Select1 = 1
+                Ch1Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 3
                 Mod1.State = "PM"
                 Return (True)
             Else
-                Select1 = 0
+                Ch1Mode = 0
             End If
 
             AFG.SendQuery("sour1:sum:stat?", strState4)
             If Val(strState4) = 1 Then
-                Select1 = 1
+                Ch1Mode = 1
                 TabControl2.SelectedIndex = 1
                 ModcobType.SelectedIndex = 4
                 Mod1.State = "SUM"
                 Return (True)
             Else
-                Select1 = 0
+                Ch1Mode = 0
             End If
 
             IsSendOK = True

@@ -895,7 +895,7 @@ Public Class dlgWaveformSetting
     End Sub
 
     Private Sub dlgWaveformSetting_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        If mdiMain.languageOK = True Then
+        If mdiMain.IsEnglish = True Then
             chinese1 = "Waveform Setting (Sample Rate:"
         Else
             chinese1 = "波形设置(采样率："
@@ -929,7 +929,7 @@ Public Class dlgWaveformSetting
                 Me.nupdnZeroCross.Visible = False
                 Me.nupdnDampFact.Visible = False
                 nupdnDuty.Value = Duty
-                If mdiMain.languageOK = True Then
+                If mdiMain.IsEnglish = True Then
                     Me.lblDuty.Text = "Duty Cycle :"
                 Else
                     Me.lblDuty.Text = "占空比："
@@ -952,7 +952,7 @@ Public Class dlgWaveformSetting
                 Me.nupdnZeroCross.Visible = False
                 Me.nupdnDampFact.Visible = False
                 nupdnDuty.Value = Duty
-                If mdiMain.languageOK = True Then
+                If mdiMain.IsEnglish = True Then
                     Me.lblDuty.Text = "Duty Cycle :"
                 Else
                     Me.lblDuty.Text = "占空比："
@@ -975,7 +975,7 @@ Public Class dlgWaveformSetting
                 Me.nupdnZeroCross.Visible = True
                 Me.nupdnDampFact.Visible = False
                 nupdnZeroCross.Value = ZeroCross
-                If mdiMain.languageOK = True Then
+                If mdiMain.IsEnglish = True Then
                     Me.lblDuty.Text = "Zero Cross :"
                 Else
                     Me.lblDuty.Text = "零交叉："
@@ -998,7 +998,7 @@ Public Class dlgWaveformSetting
                 Me.nupdnZeroCross.Visible = False
                 Me.nupdnDampFact.Visible = True
                 nupdnDampFact.Value = DampFact
-                If mdiMain.languageOK = True Then
+                If mdiMain.IsEnglish = True Then
                     Me.lblDuty.Text = "Damp Fact :"
                 Else
                     Me.lblDuty.Text = "倍数："
@@ -1486,7 +1486,7 @@ Public Class dlgWaveformSetting
         For i = 1 To Me.txtBinaryData.Text.Length
             If Mid(Me.txtBinaryData.Text, i, 1) Like "[0-1]" = False Then
 
-                If mdiMain.languageOK = True Then
+                If mdiMain.IsEnglish = True Then
                     MyString = "Please enter a vaild binary data."
                 Else
                     MyString = "请键入一个有效的二进制数据。"

@@ -110,7 +110,7 @@ Public Class frmSendOutProgress
         End Select
 
 
-        If mdiMain.languageOK Then
+        If mdiMain.IsEnglish Then
             sSend = "Send waveform to Instrument (Interface:"
             sImport = "Read waveform data from Instrument (Interface:"
         Else
@@ -191,7 +191,7 @@ Public Class frmSendOutProgress
                 ' These range checks apply only when afgselectvalue.selectvalue is 1. Any other
                 ' value sends without them.
                 If (SendOutWaveStartPoint > 4094 Or SendOutWaveStartPoint < 0) Then
-                    If mdiMain.languageOK Then
+                    If mdiMain.IsEnglish Then
                         strTips1 = "Start point for 0 to 4095!"
                     Else
                         strTips1 = "起始点范围 0-4095!"
@@ -202,7 +202,7 @@ Public Class frmSendOutProgress
                 End If
 
                 If (SendOutWaveStopPoint > 4095) Then
-                    If mdiMain.languageOK Then
+                    If mdiMain.IsEnglish Then
                         strTips2 = "Wave length for 1 to 4096!"
                     Else
                         strTips2 = "波长范围1-4096!"
@@ -270,7 +270,7 @@ WriteWaveAFG3000:
             ProgressBar1.Minimum = 0
             ProgressBar1.Maximum = 100
 
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 strProgress = "Sending Progress"
             Else
                 strProgress = "传输进度"
@@ -428,7 +428,7 @@ WriteWaveAFG3000:
                                     ' Starting from 10000, only a lower estimate replaces the
                                     ' shown one, so the displayed time never climbs.
                                     If RemindSecByKB > RemainSecond Then RemindSecByKB = RemainSecond
-                                    If mdiMain.languageOK Then
+                                    If mdiMain.IsEnglish Then
                                         strTimeRemaining = "Evaluating remaining : "
                                     Else
                                         strTimeRemaining = "预计剩余时间为："
@@ -440,7 +440,7 @@ WriteWaveAFG3000:
 
                                 End While
                             Case Else
-                                If mdiMain.languageOK Then
+                                If mdiMain.IsEnglish Then
                                     ExpNotConnect = "Invalid interface !"
                                 Else
                                     ExpNotConnect = "无效的界面！"
@@ -474,7 +474,7 @@ WriteWaveAFG3000:
 
             Else    '命令连接失败
 
-                If mdiMain.languageOK Then
+                If mdiMain.IsEnglish Then
                     strPrompt = "Failed to connect to arbitrary function generator."
                 Else
                     strPrompt = "连接任意函数发生器失败."
@@ -527,7 +527,7 @@ WriteWaveAFG2000: 'if successful connection
             ProgressBar1.Minimum = 0
             ProgressBar1.Maximum = 100
 
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 strProgress = "Sending Progress"
             Else
                 strProgress = "传输进度"
@@ -615,7 +615,7 @@ WriteWaveAFG2000: 'if successful connection
 
             Else    '命令连接失败
 
-                If mdiMain.languageOK Then
+                If mdiMain.IsEnglish Then
                     ExpNotConnect = "Failed to connect to arbitrary function generator."
                 Else
                     ExpNotConnect = "连接任意函数发生器失败."
@@ -693,7 +693,7 @@ WriteWaveAFG2000: 'if successful connection
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
 
-            If mdiMain.languageOK Then
+            If mdiMain.IsEnglish Then
                 ExpText = "Reading Progress"
             Else
                 ExpText = "读取进度"
@@ -811,7 +811,7 @@ WriteWaveAFG2000: 'if successful connection
                             End If
 
                             Dim strRemainingTime As String
-                            If mdiMain.languageOK Then
+                            If mdiMain.IsEnglish Then
                                 strRemainingTime = "Evaluating remaining : "
                             Else
                                 strRemainingTime = "预计剩余时间为："
@@ -858,7 +858,7 @@ WriteWaveAFG2000: 'if successful connection
                 Application.DoEvents()
             Else
 
-                If mdiMain.languageOK Then
+                If mdiMain.IsEnglish Then
                     ExpNotConnect = "Failed to connect to arbitrary function generator."
                 Else
                     ExpNotConnect = "连接任意函数发生器失败."

@@ -11,7 +11,7 @@ Partial Public Class mdiMain
 
     Friend TopTSPanel As New System.Windows.Forms.ToolStripPanel
     Friend SaveFileDialog As New System.Windows.Forms.SaveFileDialog
-    Public languageOK As Boolean = True
+    Public IsEnglish As Boolean = True
     Public PageMargin As New Margins
     Public PageLandscape As Boolean = True
     Public button1OK As Boolean = True
@@ -96,7 +96,7 @@ Partial Public Class mdiMain
                 ' The chosen folder is remembered so the next open or save dialog starts there.
                 FileFolder = My.Computer.FileSystem.GetParentPath(FileName)
                 If ReadArbFile(FileName, Pts) Then
-                    If languageOK Then
+                    If IsEnglish Then
                         StrLanguage = "Do you want to open a new window?"
                     Else
                         StrLanguage = "开启一个新窗口？"
@@ -106,7 +106,7 @@ Partial Public Class mdiMain
                         ' returns True. SampRateMax is scaled by 10^6 before the comparison, so
                         ' SampRateMax = 1 allows SRate up to 1,000,000.
                         If SRate > SampRateMax * 10 ^ 6 Or WaveLength > DefaultPoints Then
-                            If languageOK Then
+                            If IsEnglish Then
                                 StrLanguage = "sample rate OR length too long,please select again"
                             Else
                                 StrLanguage = "采样率或者长度太大，请重新选择"
@@ -198,7 +198,7 @@ Partial Public Class mdiMain
                 ActiveForm1.Text = My.Computer.FileSystem.GetName(FileName)
                 ActiveFormToolStripLabel.Text = ActiveForm1.Text
                 If IsSelect Then
-                    If languageOK Then
+                    If IsEnglish Then
 
                         ' Chr(34) is a double quote and Chr(9) a tab. Length is inclusive, so
                         ' start 100 and end 199 report length 100.
@@ -212,7 +212,7 @@ Partial Public Class mdiMain
                     End If
                     MsgBox(StrSelect, MsgBoxStyle.OkOnly, Nothing)
                 Else
-                    If languageOK Then
+                    If IsEnglish Then
                         StrLanguage = "The wave is saved to "
                     Else
                         StrLanguage = "波形保存于："

@@ -125,7 +125,7 @@ Partial Public Class mdiMain
                     Sw.Close()
                 End Try
             Else
-                If languageOK = True Then msg = "Please enter filename." Else msg = "请输入文件名。"
+                If IsEnglish = True Then msg = "Please enter filename." Else msg = "请输入文件名。"
                 MsgBox(msg)
             End If
         Catch ex As Exception
@@ -186,7 +186,7 @@ Partial Public Class mdiMain
             End While
             sw.Close()
             If FindLength = False Or findStart = False Then
-                If languageOK Then
+                If IsEnglish Then
                     msg = "File format error!"
                 Else
                     msg = "文件格式错误！"

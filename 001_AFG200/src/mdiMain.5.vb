@@ -8,11 +8,11 @@ Partial Public Class mdiMain
 
     ''' <summary>
     ''' Replaces the caption of every menu item, tooltip and dialog control with English text, and
-    ''' sets languageOK. The dialogs are updated through the names used here, so their texts change
+    ''' sets IsEnglish. The dialogs are updated through the names used here, so their texts change
     ''' without the dialogs being shown.
     ''' </summary>
     Private Sub EnglishToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnglishToolStripMenuItem.Click
-        languageOK = True
+        IsEnglish = True
         ' The "&" before a letter makes it the menu's access key, so "File(&F)" displays as
         ' File(F) with F underlined and opens on Alt+F.
         FileMenu.Text = "File(&F)"
