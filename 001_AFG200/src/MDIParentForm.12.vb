@@ -1,9 +1,6 @@
 Partial Public Class MDIParentForm
 
     Private Sub CH2cobWaveform_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CH2cobWaveform.SelectedIndexChanged
-        Dim Result1, UnitLabel As String
-        Result1 = ""
-        UnitLabel = ""
         Try
             Select Case CH2cobWaveform.SelectedIndex
                 ' These clamps run before the guard, so a clamped value fires
@@ -323,13 +320,6 @@ Partial Public Class MDIParentForm
         Try
             If (IsSendOK) Then
                 IsSendOK = False
-                If (CH2cobWaveform.SelectedIndex = 0) Then
-                    inta2 = 2
-                ElseIf (CH2cobWaveform.SelectedIndex = 2) Then
-                    inta2 = 3
-                Else
-                    inta2 = 1
-                End If
                 Select Case Ch2cobAmpl.SelectedIndex
                     ' Index 0 shows the value times 1000, so 1.5 reads 1500, and AmplUnitcount2
                     ' converts back.

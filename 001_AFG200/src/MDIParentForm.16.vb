@@ -401,8 +401,6 @@ Partial Public Class MDIParentForm
     '-------------------------------------------------
     '函数发生器
     Private Sub FunctionGen(ByVal Waveform As String)
-        Dim AmptForOffset As Single = 2.64
-        Dim YR As Single = 1
         Dim i As Integer
         Dim RadianFor As Double                            '波形节点角度，用于研究
         Dim FuncStr As String

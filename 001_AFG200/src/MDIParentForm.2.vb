@@ -15,8 +15,6 @@ Partial Public Class MDIParentForm
     Dim Vp As Double = 0.5
     Dim VHi As Integer = 500
     Dim VLo As Integer = -500
-    Dim inta As Integer = 2
-    Dim inta2 As Integer = 2
     Dim IsSendOK As Boolean = False
     Dim Channel As String = "Source1:"
     Dim LastWaveform As String = "Sin"

@@ -1,7 +1,6 @@
 Public Class SendForm
     Dim LastCMD As String = "*IDN?"
     Dim IsSendOK As Boolean = True
-    Dim I As Integer = 0
 
     Private Sub buttWrite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
@@ -18,7 +17,6 @@ Public Class SendForm
         Try
             If IsSendOK Then
                 IsSendOK = False  'Disable event
-                I += 1
                 Starttime = timeGetTime()
                 AFG.Write(LastCMD + vbCrLf)
                 AFG.Delay(200)

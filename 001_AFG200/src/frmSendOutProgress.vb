@@ -11,7 +11,6 @@ Public Class frmSendOutProgress
     ''' so a send started from this dialog fits in one section.
     ''' </summary>
     Dim SectionLength As Long = 1024 ^ 2                                       'every time point length to be send
-    Dim SectionLength2000 As Long = 1000
     Dim CountDown As Long = 1
     Dim CountInitVal As Integer = 10
     Public s As String
