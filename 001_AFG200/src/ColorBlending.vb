@@ -195,7 +195,7 @@ Module ColorBlendingModule
         ''' </summary>
         Private Function PerChannelProcess(ByRef destImg As Image, ByVal destX As Integer, ByVal destY As Integer, ByVal destWidth As Integer, ByVal destHeight As Integer, ByRef srcImg As Image, ByVal srcX As Integer, ByVal srcY As Integer, ByVal ChannelProcessFunction As PerChannelProcessDelegate) As Bitmap
             ' Prepare destination image object "bmpTarget" copy of destImage with 24bppRgb format
-            Dim bmpTarget As New Bitmap(CType(destImg, Image))
+            Dim bmpTarget As New Bitmap(destImg)
             ' Locking as Format24bppRgb gives 3 bytes per pixel in B, G, R order whatever the
             ' stored format is. ReadWrite makes GDI+ write the edited bytes back on UnlockBits.
             Dim destlockBdata As System.Drawing.Imaging.BitmapData = bmpTarget.LockBits(New Rectangle(destX, destY, destWidth, destHeight), Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
@@ -257,7 +257,7 @@ Module ColorBlendingModule
         ''' </summary>
         Private Function RGBProcess(ByRef destImg As Image, ByVal destX As Integer, ByVal destY As Integer, ByVal destWidth As Integer, ByVal destHeight As Integer, ByRef srcImg As Image, ByVal srcX As Integer, ByVal srcY As Integer, ByVal RGBProcessFunction As RGBProcessDelegate) As Bitmap
             ' Prepare destination image object "bmpTarget" copy of destImage with 24bppRgb format
-            Dim bmpTarget As New Bitmap(CType(destImg, Image))
+            Dim bmpTarget As New Bitmap(destImg)
             Dim destlockBdata As System.Drawing.Imaging.BitmapData = bmpTarget.LockBits(New Rectangle(destX, destY, destWidth, destHeight), _
                 Imaging.ImageLockMode.ReadWrite, Imaging.PixelFormat.Format24bppRgb)
 

@@ -635,9 +635,9 @@ Public Class Form1
             If k + EditLeft <= UBound(Pts) Then
                 pt(k).X = MP.CXtoPix(k + EditLeft)
                 pt(k).Y = MP.CYtoPix(Pts(CInt(k + EditLeft)))
-                pt2(k * 2).X = CInt(MP.CXtoPix(k + EditLeft))
-                pt2(k * 2).Y = CInt(MP.CYtoPix(Pts(CInt(k + EditLeft))))
-                pt2(k * 2 + 1).X = CInt(MP.CXtoPix(k + 1 + EditLeft))
+                pt2(k * 2).X = MP.CXtoPix(k + EditLeft)
+                pt2(k * 2).Y = MP.CYtoPix(Pts(CInt(k + EditLeft)))
+                pt2(k * 2 + 1).X = MP.CXtoPix(k + 1 + EditLeft)
                 pt2(k * 2 + 1).Y = pt2(k * 2).Y
             End If
 
@@ -655,9 +655,9 @@ Public Class Form1
         mybrush = New SolidBrush(Me.BackColor)
         ' Whatever was drawn above, below and right of the frame is covered with the form color,
         ' so the trace does not show outside the edit window there.
-        MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), 0, CInt(Me.ClientSize.Width), CInt(MP.CYtoPix(EditTop) - 2))
-        MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), CInt(MP.CYtoPix(EditTop - EditHeight) + 2), CInt((Me.ClientSize.Width)), CInt(Me.ClientSize.Height) - MP.CYtoPix(EditTop - EditHeight))
-        MP.MyGraphic.FillRectangle(mybrush, CInt(MP.CXtoPix(EditLeft + EditWidth) + 2), CInt(MP.CYtoPix(EditTop)), CInt((Me.ClientSize.Width)) - MP.CXtoPix(EditWidth + EditLeft), MP.CHtoPix(EditHeight))
+        MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), 0, Me.ClientSize.Width, MP.CYtoPix(EditTop) - 2)
+        MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft), MP.CYtoPix(EditTop - EditHeight) + 2, Me.ClientSize.Width, Me.ClientSize.Height - MP.CYtoPix(EditTop - EditHeight))
+        MP.MyGraphic.FillRectangle(mybrush, MP.CXtoPix(EditLeft + EditWidth) + 2, MP.CYtoPix(EditTop), Me.ClientSize.Width - MP.CXtoPix(EditWidth + EditLeft), MP.CHtoPix(EditHeight))
         'Mark the insert position
         If InsertPosition <= UBound(Pts) Then
 
@@ -704,9 +704,9 @@ Public Class Form1
             ' The bottom label is lifted by 0.8 of its height instead of 0.5, so it sits higher
             ' than the others.
             If i > 0 Then
-                MP.MyGraphic.DrawString(MyStr, myFont, Brushes.Black, CInt((MP.CXtoPix(EditLeft) - stringSize1.Width + 5)), CInt(CInt(MP.CYtoPix(yNumber) - stringSize1.Height * 0.5)))
+                MP.MyGraphic.DrawString(MyStr, myFont, Brushes.Black, CInt((MP.CXtoPix(EditLeft) - stringSize1.Width + 5)), CInt(MP.CYtoPix(yNumber) - stringSize1.Height * 0.5))
             Else 'Move down a little;
-                MP.MyGraphic.DrawString(MyStr, myFont, Brushes.Black, CInt((MP.CXtoPix(EditLeft) - stringSize1.Width + 5)), CInt(CInt(MP.CYtoPix(yNumber) - stringSize1.Height * 0.8)))
+                MP.MyGraphic.DrawString(MyStr, myFont, Brushes.Black, CInt((MP.CXtoPix(EditLeft) - stringSize1.Width + 5)), CInt(MP.CYtoPix(yNumber) - stringSize1.Height * 0.8))
             End If
             'Unit(Volt)
         Next

@@ -36,7 +36,7 @@ Partial Public Class MDIParentForm
                 Case 3
                     Select Case Ch2cobFreq.SelectedIndex
                         Case 0
-                            If Ch2FreqNum.Value < CType(500, Decimal) Then
+                            If Ch2FreqNum.Value < 500 Then
                                 Ch2FreqNum.Value = 500
                             End If
                         Case 1
