@@ -1346,9 +1346,9 @@ Public Class Form1
 
         Dim x1, y1, x2, y2 As Double
         For i = 0 To UBound(FullLengthPoints)
-            ' -9999 marks an empty slot, so a real sample of exactly -9999 is treated as empty
+            ' BlankPointValue (-9999) marks an empty slot, so a real sample of exactly -9999 is treated as empty
             ' too.
-            FullLengthPoints(i) = -9999
+            FullLengthPoints(i) = BlankPointValue
         Next
 
         Dim mulTiples As Double
@@ -1367,13 +1367,13 @@ Public Class Form1
                 End If
             Next
 
-            If FullLengthPoints(UBound(FullLengthPoints)) = -9999 Then
+            If FullLengthPoints(UBound(FullLengthPoints)) = BlankPointValue Then
                 j = UBound(FullLengthPoints)
-                While FullLengthPoints(j) = -9999
+                While FullLengthPoints(j) = BlankPointValue
                     j = j - 1
                 End While
                 x2 = j : j -= 1
-                While FullLengthPoints(j) = -9999
+                While FullLengthPoints(j) = BlankPointValue
                     j -= 1
                 End While
                 x1 = j
@@ -1385,25 +1385,25 @@ Public Class Form1
 
             i = 0
             While i <= UBound(FullLengthPoints)
-                If FullLengthPoints(i) = -9999 Then 'This point doesn't exist
+                If FullLengthPoints(i) = BlankPointValue Then 'This point doesn't exist
                     j = i
                     ' x1 is the known sample just left of the gap, and x2 is the next known one to
                     ' the right.
                     x1 = i - 1
                     y1 = FullLengthPoints(CInt(x1))
 
-                    While j < UBound(FullLengthPoints) And FullLengthPoints(j) = -9999
+                    While j < UBound(FullLengthPoints) And FullLengthPoints(j) = BlankPointValue
                         j += 1
                     End While
 
 
-                    If FullLengthPoints(j) <> -9999 Then 'Otherwise this point exist and j is the index
+                    If FullLengthPoints(j) <> BlankPointValue Then 'Otherwise this point exist and j is the index
                         x2 = j
                         y2 = FullLengthPoints(CInt(x2))
                     End If
                     j = i 'j is reset because now our x1 is the y index
                     While j <= UBound(FullLengthPoints)
-                        If FullLengthPoints(j) <> -9999 Then Exit While
+                        If FullLengthPoints(j) <> BlankPointValue Then Exit While
                         FullLengthPoints(j) = InterpolateY(x1, y1, x2, y2, j)
                         j += 1
                     End While

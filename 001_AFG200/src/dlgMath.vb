@@ -318,8 +318,8 @@ Public Class dlgMath
             If chkMathSize.Checked And (length1 <> length2) Then
                 ReDim Oper2(length1)
                 For i = 0 To UBound(Oper2)
-                    ' -9999.0 marks slots not yet filled.
-                    Oper2(i) = -9999.0
+                    ' BlankPointValue (-9999) marks slots not yet filled.
+                    Oper2(i) = BlankPointValue
                 Next
                 If length2 < length1 Then
                     ' Source sample i lands at CInt(i * radio). CInt rounds halves to even, so
@@ -333,14 +333,14 @@ Public Class dlgMath
                     ' for slot 9.
                     If UBound(Oper2Temp) = 0 Then
                         Oper2(UBound(Oper2)) = Oper2Temp(0)
-                    ElseIf Oper2(UBound(Oper2)) = -9999.0 Then
+                    ElseIf Oper2(UBound(Oper2)) = BlankPointValue Then
                         j = UBound(Oper2)
-                        Do Until Oper2(j) <> -9999.0
+                        Do Until Oper2(j) <> BlankPointValue
                             j -= 1
                         Loop
                         xRight = j
                         j -= 1
-                        Do Until Oper2(j) <> -9999.0
+                        Do Until Oper2(j) <> BlankPointValue
                             j -= 1
                         Loop
                         xLeft = j
@@ -352,20 +352,20 @@ Public Class dlgMath
                     ' Each run of empty slots is filled by InterpolateY, between the sample just
                     ' left of the run and the next placed sample.
                     While (i <= UBound(Oper2))
-                        If Oper2(i) = -9999.0 Then
+                        If Oper2(i) = BlankPointValue Then
                             j = i
                             xLeft = i - 1
                             yLeft = Oper2(CInt(xLeft))
-                            Do Until j >= UBound(Oper2) Or Oper2(j) <> -9999.0
+                            Do Until j >= UBound(Oper2) Or Oper2(j) <> BlankPointValue
                                 j += 1
                             Loop
-                            If Oper2(j) <> -9999.0 Then
+                            If Oper2(j) <> BlankPointValue Then
                                 xRight = j
                                 yRight = Oper2(CInt(xRight))
                             End If
                             j = i
                             Do Until j > UBound(Oper2)
-                                If Oper2(j) <> -9999.0 Then
+                                If Oper2(j) <> BlankPointValue Then
                                     Exit Do
                                 End If
                                 Oper2(j) = InterpolateY(xLeft, yLeft, xRight, yRight, j)
