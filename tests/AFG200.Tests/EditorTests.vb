@@ -85,7 +85,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub SaveAsThenOpenGivesTheSamePoints()
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg5-wave.csv")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-wave.csv")
         IO.File.Delete(file)
         Try
             Ui.Run(Sub()
@@ -99,7 +99,7 @@ Public Class EditorTests
                        Ui.AnswerFile(file)
                        Ui.App.mdiMain.OpenToolStripMenuItem.PerformClick()
                        Assert.NotSame(w, ActiveForm1)
-                       Assert.Equal("afg5-wave.csv", ActiveForm1.Text)
+                       Assert.Equal("afg-wave.csv", ActiveForm1.Text)
                        Assert.Equal(120000000.0, ActiveForm1.SampleRate)
                        Assert.Equal(4, ActiveForm1.EndPosition)
                        Assert.Equal({0.0, 100, -200, 511, -511, 0}, Pts(ActiveForm1, 0, 6))
@@ -111,7 +111,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub SaveAsWritesTheSelectionAndOpenPastesItAtTheInsertPoint()
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg5-selection.csv")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-selection.csv")
         IO.File.Delete(file)
         Try
             Ui.Run(Sub()
@@ -136,8 +136,8 @@ Public Class EditorTests
 
     <Fact>
     Public Sub OpenRefusesABadHeaderAndAWaveLongerThanTheMemory()
-        Dim bad As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg5-bad.csv")
-        Dim tooLong As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg5-long.csv")
+        Dim bad As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-bad.csv")
+        Dim tooLong As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-long.csv")
         IO.File.WriteAllLines(bad, {"Begin:,0,", "Size:,3,", "Rate:,1000,", "1,", "2,", "3,"})
         IO.File.WriteAllLines(tooLong, {"Start:,0,", "Length:,5000,", "Sample Rate:,1000,", "1,"})
         Try
@@ -548,7 +548,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub ContentsOpensHelpChmBesideTheProgram()
-        Dim viewer As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg5-viewer.sh")
+        Dim viewer As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-viewer.sh")
         Dim asked As String = viewer & ".txt"
         IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & asked & """" & vbLf)
         Process.Start("chmod", "+x " & viewer).WaitForExit()
@@ -576,7 +576,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub SelectAllTakesTheWaveThatSaveWritesAndOpenLists()
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg12-all.csv")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-all.csv")
         Try
             Ui.Run(Sub()
                        Dim w As Form1 = Editor()
@@ -596,7 +596,7 @@ Public Class EditorTests
                                                 CType(f.CancelButton, Button).PerformClick()
                                             End Sub)
                        m.OpenToolStripMenuItem.PerformClick()
-                       Assert.Contains("afg12-all.csv", listed)
+                       Assert.Contains("afg-all.csv", listed)
                    End Sub)
         Finally
             IO.File.Delete(file)
@@ -638,7 +638,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub AFileRefusedAsTooLongLeavesNoWindowBehind()
-        Dim tooLong As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg12-long.csv")
+        Dim tooLong As String = IO.Path.Combine(IO.Path.GetTempPath(), "afg-too-long.csv")
         IO.File.WriteAllLines(tooLong, {"Start:,0,", "Length:,5000,", "Sample Rate:,1000,", "1,"})
         Try
             Ui.Run(Sub()
