@@ -7,4 +7,4 @@ bash stubs/printer.sh
 stubs/instrument/run.sh "${AFG_PORT:-/dev/ttyUSB0}" &
 trap 'kill $! 2>/dev/null' EXIT
 sleep 2
-mono 001_AFG200/src/bin/Debug/net48/AFG200.exe "$@"
+mono AFG200/src/bin/Debug/net48/AFG200.exe "$@"
