@@ -31,7 +31,7 @@ Public Class dlgSelectAFG
         mdiMain.Text = "Arbitrary Waveform Editing Software "
         ' dlgSampleRate reads selectvalue through this reference to apply the 4096 point cap.
         afgselectvalue = Me
-        mdiMain.button1OK = False
+        mdiMain.ShowSelectAFGOnNew = False
 
         mdiMain.ShowNewActiveForm(True) 'Open new file dialog when program start
         Me.Close()
@@ -93,7 +93,7 @@ Public Class dlgSelectAFG
         mdiMain.Text = UCase(ComboBox1.Text) & " Arbitrary Waveform Editing Software (Ver:" & My.Application.Info.Version.ToString & ")"
 
         afgselectvalue = Me
-        mdiMain.button1OK = False
+        mdiMain.ShowSelectAFGOnNew = False
         mdiMain.ShowNewActiveForm(True) 'Open new file dialog when program start
         ' The main menus and toolbars are enabled only after a model's limits have been set.
         mdiMain.MenuStrip1.Enabled = True

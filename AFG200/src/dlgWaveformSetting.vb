@@ -6,7 +6,7 @@ Public Class dlgWaveformSetting
     Dim Pts() As Double
     Public EditWidth, EditHeight, EditTop, EditLeft, EditXDiv, EditYDiv As Double
     Public ZoomR As Integer
-    Public chinese1 As String
+    Public TitlePrefix As String
     ''' <summary>
     ''' These defaults are overwritten in Load from the controls and the active sample rate.
     ''' </summary>
@@ -896,13 +896,13 @@ Public Class dlgWaveformSetting
 
     Private Sub dlgWaveformSetting_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If mdiMain.IsEnglish = True Then
-            chinese1 = "Waveform Setting (Sample Rate:"
+            TitlePrefix = "Waveform Setting (Sample Rate:"
         Else
-            chinese1 = "波形设置(采样率："
+            TitlePrefix = "波形设置(采样率："
         End If
         ' The sample rate of ActiveForm1, when it exists, is shown in the title.
         If ActiveForm1 IsNot Nothing Then SampleRate = ActiveForm1.SampleRate
-        Me.Text = chinese1 & FormatNumber(SampleRate, 6, TriState.UseDefault, TriState.UseDefault, TriState.True) & "Hz)"
+        Me.Text = TitlePrefix & FormatNumber(SampleRate, 6, TriState.UseDefault, TriState.UseDefault, TriState.True) & "Hz)"
 
 
     End Sub

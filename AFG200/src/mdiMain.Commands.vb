@@ -14,7 +14,7 @@ Partial Public Class mdiMain
     Public IsEnglish As Boolean = True
     Public PageMargin As New Margins
     Public PageLandscape As Boolean = True
-    Public button1OK As Boolean = True
+    Public ShowSelectAFGOnNew As Boolean = True
     Public MaxAmp1 As Single = 0
     Public MinAmp1 As Single = 0
     Public MaxAmp2 As Single = 0
@@ -54,9 +54,9 @@ Partial Public Class mdiMain
         Me.Controls.Add(MenuStrip1)
     End Sub
     Public Sub ShowNewForm(ByVal sender As Object, ByVal e As EventArgs) Handles NewToolStripMenuItem.Click, NewToolStripButton.Click
-        ' When button1OK is set, a new window first goes through the dlgSelectAFG dialog.
+        ' When ShowSelectAFGOnNew is set, a new window first goes through the dlgSelectAFG dialog.
         ' Otherwise a child form opens directly.
-        If button1OK Then
+        If ShowSelectAFGOnNew Then
             dlgSelectAFG.Show()
             dlgSelectAFG.Owner = Me
             dlgSelectAFG.Focus()
