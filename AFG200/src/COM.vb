@@ -7,7 +7,7 @@ Public Class COM
     Private PerformFreq As Long
     Private IConnected As Boolean = False
     Private ErrMessage As ErrorMessage
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
     Public Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef X As Long) As Short
     Public Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef X As Long) As Short
 
@@ -32,12 +32,9 @@ Public Class COM
                     Delay(100)
                     Me.Open()
                     Delay(100)
-                    IDNames = GetIDN()
-                    InstrumentState.IDNames = IDNames
-                Else
-                    IDNames = GetIDN()
-                    InstrumentState.IDNames = IDNames
                 End If
+                IDNames = GetIDN()
+                InstrumentState.IDNames = IDNames
             Catch ex As Exception
                 ErrorCount += 1
                 ' An access error is retried up to 10 times; the eleventh is thrown.
@@ -82,11 +79,9 @@ Public Class COM
                     Delay(100)
                     Me.Open()
                     Delay(200)
-                    ' Any reply to *OPC? counts as success, so no identity check is made here.
-                    SendQuery("*OPC?", OutData)
-                Else
-                    SendQuery("*OPC?", OutData)
                 End If
+                ' Any reply to *OPC? counts as success, so no identity check is made here.
+                SendQuery("*OPC?", OutData)
             Catch ex As Exception
                 ErrorCount += 1
                 If ex.GetType.Name = "UnauthorizedAccessException" And (ErrorCount <= 10) Then
@@ -231,7 +226,7 @@ Public Class COM
         Try
             ' timeGetTime counts milliseconds, so the default of 1 becomes a limit of 1000 ms.
             TimeOut_S = TimeOut_S * 1000
-            FirstTime = timeGetTime() And &HFFFFFFFFL
+            FirstTime = timeGetTime()
             If SendCMD(Command) Then
 
                 Delay(Delay_mS)
