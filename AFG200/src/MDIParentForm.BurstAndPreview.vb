@@ -559,9 +559,12 @@ Partial Public Class MDIParentForm
             End Select
 
             ' With tracking on, channel 1 copies the unit index and the displayed value.
-            ' CH1cobWidth_SelectedIndexChanged returns at once because IsSendOK is still False.
+            ' CH1cobWidth_SelectedIndexChanged returns at once because IsSendOK is still False,
+            ' so the unit factor and decimal places are copied here too.
             If TrackCpl Then
                 CH1cobWidth.SelectedIndex = CH2cobWidth.SelectedIndex
+                WidthUnit1 = WidthUnit2
+                ch1DutySymmNum.DecimalPlaces = ch2DutySymmNum.DecimalPlaces
                 ch1DutySymmNum.Value = ch2DutySymmNum.Value
             End If
 
@@ -595,6 +598,8 @@ Partial Public Class MDIParentForm
 
             If TrackCpl Then
                 CH2cobWidth.SelectedIndex = CH1cobWidth.SelectedIndex
+                WidthUnit2 = WidthUnit1
+                ch2DutySymmNum.DecimalPlaces = ch1DutySymmNum.DecimalPlaces
                 ch2DutySymmNum.Value = ch1DutySymmNum.Value
             End If
 

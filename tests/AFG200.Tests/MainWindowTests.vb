@@ -227,6 +227,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub TrackingCarriesAPulseWidthUnitToTheOtherChannel()
+        Ui.Run(Sub()
+                   Dim f As MDIParentForm = Connect()
+                   f.PulseToolStripButton.PerformClick()
+                   f.TabControl1.SelectedIndex = 1
+                   f.PulseToolStripButton.PerformClick()
+                   f.TabControl1.SelectedIndex = 0
+                   Ui.Click(f.CplRbTrack)
+                   f.CH1cobWidth.SelectedIndex = 2
+                   f.TabControl1.SelectedIndex = 1
+                   f.ch2DutySymmNum.Value = 0.3D
+                   Assert.Equal(0.0003, Val(Ui.Ask("sour2:pulse:width?")))
+                   f.CH2cobWidth.SelectedIndex = 1
+                   f.TabControl1.SelectedIndex = 0
+                   f.ch1DutySymmNum.Value = 20
+                   Assert.Equal(0.00002, Val(Ui.Ask("sour1:pulse:width?")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OneChannelModelKeepsTheSyncSourceButtonsOff()
         Ui.Run(Sub()
                    Dim f As MDIParentForm = Connect(Ui.Port125)
