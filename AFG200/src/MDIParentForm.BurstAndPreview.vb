@@ -433,20 +433,20 @@ Partial Public Class MDIParentForm
                         ' Where Case ranges overlap, the first match wins. With Offset 0 the shape
                         ' rises from 0 to Vp over 0 to 45°, holds Vp until 135°, falls to -Vp at
                         ' 225°, holds until 315°, and climbs back to 0 at 360°. The clamps cut
-                        ' each linear segment at ±Vp.
+                        ' each linear segment at Offset ± Vp.
                         Select Case RadianFor
                             Case 0 To 90
                                 Pts(i) = (2 * Vp / 90) * (RadianFor) + Offset ' 0; Vp;
-                                If Pts(i) > Vp Then Pts(i) = Vp
-                                If Pts(i) < -Vp Then Pts(i) = -Vp
+                                If Pts(i) > Vp + Offset Then Pts(i) = Vp + Offset
+                                If Pts(i) < -Vp + Offset Then Pts(i) = -Vp + Offset
                             Case 90 To 270
                                 Pts(i) = (4 * Vp - (2 * Vp / 90) * RadianFor) + Offset 'Vp; 2*Vp; -Vp;
-                                If Pts(i) > Vp Then Pts(i) = Vp
-                                If Pts(i) < -Vp Then Pts(i) = -Vp
+                                If Pts(i) > Vp + Offset Then Pts(i) = Vp + Offset
+                                If Pts(i) < -Vp + Offset Then Pts(i) = -Vp + Offset
                             Case 270 To 360
                                 Pts(i) = (-8 * Vp + (2 * Vp / 90) * RadianFor) + Offset '-Vp; 0
-                                If Pts(i) > Vp Then Pts(i) = Vp
-                                If Pts(i) < -Vp Then Pts(i) = -Vp
+                                If Pts(i) > Vp + Offset Then Pts(i) = Vp + Offset
+                                If Pts(i) < -Vp + Offset Then Pts(i) = -Vp + Offset
                         End Select
                     Next
 
